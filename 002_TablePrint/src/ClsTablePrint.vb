@@ -5,6 +5,11 @@ Public Class ClsTablePrint
     Public Const cColAlign_Left As Integer = 0
     Public Const cColAlign_Center As Integer = 1
     Public Const cColAlign_Right As Integer = 2
+    Public Enum ALIGNmth
+        LEFT = cColAlign_Left
+        CENTER = cColAlign_Center
+        RIGHT = cColAlign_Right
+    End Enum
     ''' <summary>
     ''' The paper constants index _paperNames, so their order must match it.
     ''' </summary>

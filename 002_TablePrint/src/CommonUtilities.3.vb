@@ -106,7 +106,7 @@ Partial Public Class CommonUtilities
             d1 = DateAdd("m", 1, pDate)
             d2 = DateAdd("d", -1, d1)
 
-            Ret = Year(d2) * 10000 + Month(d2) * 100 + Day(d2)
+            Ret = Year(d2) * 10000 + Month(d2) * 100 + DateAndTime.Day(d2)
 
         End If
         Return Ret

@@ -4,6 +4,8 @@ Partial Public Class CommonUtilities
     Public Const cCmb項目max As Integer = 30
 
     Dim OwnerForm As Form
+    Public gColor白 As Color = Color.White
+    Public gColor薄黄 As Color = Color.LightYellow
 
     Private Function ReadRegistryValue(appName As String, section As String, subSection As String, valueName As String, defaultValue As Object) As Object
         Return ReadRegistryValue(appName.Trim + "\" + section.Trim + "\" + subSection.Trim, valueName, defaultValue)

@@ -74,6 +74,22 @@ Partial Public Class CommonUtilities
     '変換
     '-------------------------------------------------------------------------------------------------------------
 
+    Function atCInt(ByVal pStr As String) As Integer
+        Return ParseInteger(pStr)
+    End Function
+    Function atCInt(ByVal pObj As Object) As Integer
+        Return ParseInteger(pObj)
+    End Function
+    Function atGetLengthSJis(ByVal pStr As String) As Integer
+        Return ShiftJisByteCount(pStr)
+    End Function
+    Function atCutString(ByVal pStr As String, ByVal pByteLength As Integer, Optional ByVal pReserved As Object = Nothing) As String
+        Return TruncateShiftJis(pStr, pByteLength)
+    End Function
+    Function atNull補正(ByVal pVal As Object) As Object
+        Return NullToEmptyDefault(pVal)
+    End Function
+
     Function OneBool(ByVal pStr As String) As Boolean
 
         Return atOneToBool(pStr)
@@ -1025,6 +1041,12 @@ Partial Public Class CommonUtilities
         Next
         Return pArray
 
+    End Function
+
+    Private Shared _random As New Random
+
+    Public Function Rand_Next(ByVal pMin As Integer, ByVal pMax As Integer) As Integer
+        Return _random.Next(pMin, pMax + 1)
     End Function
 
     Public Function atRandomString(ByVal pMin As Integer, ByVal pMax As Integer) As String
