@@ -99,9 +99,13 @@ Public Class FrmTest印刷
         _CnOdbc.ConnectionString = StCn
         _CnOdbc.Open()
 
-        _CnOleDB = New System.Data.OleDb.OleDbConnection(StCnOLEDB)
-        _CnOleDB.ConnectionString = StCnOLEDB
-        _CnOleDB.Open()
+        Try
+            _CnOleDB = New System.Data.OleDb.OleDbConnection(StCnOLEDB)
+            _CnOleDB.ConnectionString = StCnOLEDB
+            _CnOleDB.Open()
+        Catch ex As Exception
+            MsgBox(ex.Message)
+        End Try
 
         Me.LblVersion.Text = "TeblePrintDLL Version= 0.5.0.3"
         Me.lblBarCodeLicense.Text = "バーコード印刷には、DotNetBarcode 使用"
