@@ -1,0 +1,95 @@
+Imports System.Drawing.Printing
+
+' The jobs open forms and modal dialogs and share the registry and the printer, so the tests run
+' one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+Friend Module TestSupport
+
+    Public ReadOnly A4Landscape As New Rectangle(0, 0, 1169, 827)
+
+    ''' <summary>
+    ''' Prints every page of the table through ClsTablePrint.PrintPage, each onto a Bitmap of an A4
+    ''' landscape page with margins of one inch, drawn at scale times 1/100 inch per pixel.
+    ''' </summary>
+    Public Function PrintPages(tp As TablePrint.ClsTablePrint, Optional scale As Single = 1) As List(Of Bitmap)
+        Dim pages As New List(Of Bitmap)
+        Dim settings As PageSettings = New PrintDocument().DefaultPageSettings
+        Do
+            Dim bmp As New Bitmap(CInt(A4Landscape.Width * scale), CInt(A4Landscape.Height * scale))
+            Dim e As PrintPageEventArgs
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(Color.White)
+                g.ScaleTransform(scale, scale)
+                e = New PrintPageEventArgs(g, New Rectangle(100, 100, 969, 627), A4Landscape, settings)
+                Assert.Equal(1, tp.PrintPage(e))
+            End Using
+            pages.Add(bmp)
+            If Not e.HasMorePages Then Return pages
+            Assert.True(pages.Count < 100, "PrintPage never ends the run")
+        Loop
+    End Function
+
+    ''' <summary>
+    ''' Runs action while a timer hands each window that opens to onDialog (from the message loop,
+    ''' so that onDialog may open another modal window). Returns the windows in the order they
+    ''' opened.
+    ''' </summary>
+    Public Function WithDialogs(action As Action, Optional onDialog As Action(Of Form) = Nothing) As List(Of Form)
+        Dim seen As New List(Of Form)
+        Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
+        If onDialog Is Nothing Then onDialog = Sub(f) f.Close()
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       If f.Visible AndAlso Not before.Contains(f) AndAlso Not seen.Contains(f) Then
+                                           seen.Add(f)
+                                           f.BeginInvoke(Sub() onDialog(f))
+                                       End If
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return seen
+    End Function
+
+    ''' <summary>
+    ''' Presses the button that gives the answer on a message box.
+    ''' </summary>
+    Public Sub Answer(box As Form, answer As DialogResult)
+        Dim button As Button = AllControls(box).OfType(Of Button)().First(Function(b) b.DialogResult = answer)
+        button.PerformClick()
+    End Sub
+
+    Public Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
+
+    Public Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return CType(parent.Controls.Find(name, True).Single(), T)
+    End Function
+
+    ''' <summary>
+    ''' All text of a message box, its caption first.
+    ''' </summary>
+    Public Function TextOf(box As Form) As String
+        Return box.Text & vbLf & String.Join(vbLf, AllControls(box).Select(Function(c) c.Text))
+    End Function
+
+    ''' <summary>
+    ''' The pages that a print preview's document renders, through the handler the library
+    ''' attached to it.
+    ''' </summary>
+    Public Function PreviewPages(doc As PrintDocument) As PreviewPageInfo()
+        Dim controller As New PreviewPrintController
+        doc.PrintController = controller
+        doc.Print()
+        Return controller.GetPreviewPageInfo()
+    End Function
+
+    Public Function GetField(Of T)(obj As Object, name As String) As T
+        Return CType(obj.GetType().GetField(name, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance).GetValue(obj), T)
+    End Function
+
+End Module
