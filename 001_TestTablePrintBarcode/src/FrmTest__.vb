@@ -147,7 +147,7 @@ Public Class FrmTest印刷
         End If
 
         _TablePrint.印刷初期化("JAN8,JAN8, T01, Jan13, Jan13, T04,Code39,Code39", "")
-        _TablePrint.印刷列フォーマット("")
+        _TablePrint.印刷列フォーマット("1/B8, 4/B13, 7/B39")
         _TablePrint.用紙設定 = "行高=15"
         test01DataSet()
         _TablePrint.Preview("バーコードの印刷例です")

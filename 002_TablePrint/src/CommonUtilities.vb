@@ -75,7 +75,8 @@ Partial Public Class CommonUtilities
     '-------------------------------------------------------------------------------------------------------------
 
     Function atCInt(ByVal pStr As String) As Integer
-        Return ParseInteger(pStr)
+        ' Spaces around the number are dropped, as CInt drops them: " 3" in "1/S, 3/C/1/2" is 3.
+        Return ParseInteger(Trim(pStr))
     End Function
     Function atCInt(ByVal pObj As Object) As Integer
         Return ParseInteger(pObj)
