@@ -71,21 +71,73 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
-    ''' All text of a message box, its caption first.
+    ''' All text of a message box, its caption first. Mono's message box draws its text itself and
+    ''' keeps it in msgbox_text.
     ''' </summary>
     Public Function TextOf(box As Form) As String
-        Return box.Text & vbLf & String.Join(vbLf, AllControls(box).Select(Function(c) c.Text))
+        Dim message = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Return box.Text & vbLf & If(message Is Nothing, "", CStr(message.GetValue(box))) & vbLf & String.Join(vbLf, AllControls(box).Select(Function(c) c.Text))
     End Function
 
     ''' <summary>
-    ''' The pages that a print preview's document renders, through the handler the library
-    ''' attached to it.
+    ''' Prints a document, through the handler the library attached to it, with each page drawn
+    ''' onto a Bitmap at scale times the page's 1/100 inch units per pixel.
     ''' </summary>
-    Public Function PreviewPages(doc As PrintDocument) As PreviewPageInfo()
-        Dim controller As New PreviewPrintController
+    Public Function RenderDocument(doc As PrintDocument, Optional scale As Single = 1) As List(Of Bitmap)
+        Dim controller As New BitmapPrintController(scale)
         doc.PrintController = controller
         doc.Print()
-        Return controller.GetPreviewPageInfo()
+        Return controller.Pages
+    End Function
+
+    Private Class BitmapPrintController
+        Inherits PrintController
+        Private ReadOnly _scale As Single
+        Public ReadOnly Pages As New List(Of Bitmap)
+        Private _graphics As Graphics
+
+        Public Sub New(scale As Single)
+            _scale = scale
+        End Sub
+
+        Public Overrides Function OnStartPage(document As PrintDocument, e As PrintPageEventArgs) As Graphics
+            Dim bmp As New Bitmap(CInt(e.PageBounds.Width * _scale), CInt(e.PageBounds.Height * _scale))
+            Pages.Add(bmp)
+            _graphics = Graphics.FromImage(bmp)
+            _graphics.Clear(Color.White)
+            _graphics.ScaleTransform(_scale, _scale)
+            Return _graphics
+        End Function
+
+        Public Overrides Sub OnEndPage(document As PrintDocument, e As PrintPageEventArgs)
+            _graphics.Dispose()
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Opens the sample's main window as the program starts it, closing the message that its Load
+    ''' shows where OLE DB is missing. Returns the window and the messages.
+    ''' </summary>
+    Public Function OpenSample(Optional ByRef messages As List(Of Form) = Nothing) As TestTablePrint_Barcode.FrmTest印刷
+        Dim form As New TestTablePrint_Barcode.FrmTest印刷
+        messages = WithDialogs(Sub() form.Show())
+        Return form
+    End Function
+
+    ''' <summary>
+    ''' Clicks a button of the sample's window and takes the print preview that it opens (closing
+    ''' it and any message before it). Returns the previewed document, Nothing when no preview
+    ''' opened.
+    ''' </summary>
+    Public Function ClickForPreview(form As Form, button As String, Optional ByRef messages As List(Of Form) = Nothing) As PrintDocument
+        Dim doc As PrintDocument = Nothing
+        messages = WithDialogs(Sub() Find(Of Button)(form, button).PerformClick(),
+                               Sub(f)
+                                   If TypeOf f Is PrintPreviewDialog Then doc = CType(f, PrintPreviewDialog).Document
+                                   f.Close()
+                               End Sub)
+        messages.RemoveAll(Function(f) TypeOf f Is PrintPreviewDialog)
+        Return doc
     End Function
 
     Public Function GetField(Of T)(obj As Object, name As String) As T
