@@ -120,7 +120,8 @@ Friend Module TestSupport
     ''' </summary>
     Public Function OpenSample(Optional ByRef messages As List(Of Form) = Nothing) As TestTablePrint_Barcode.FrmTest印刷
         Dim form As New TestTablePrint_Barcode.FrmTest印刷
-        messages = WithDialogs(Sub() form.Show())
+        messages = WithDialogs(Sub() form.Show(), Sub(f) If f IsNot form Then f.Close())
+        messages.Remove(form)
         Return form
     End Function
 
