@@ -570,7 +570,8 @@ Public Class ClsTablePrint
             Return -1
         End If
         StrTitle = IO.Path.GetFileNameWithoutExtension(pCSVFileName)
-        Return _SetDateFmCSV(StrTitle, p列タイトル)
+        _tableTitle = StrTitle
+        Return _SetDateFmCSV(String.Join(vbCrLf, IO.File.ReadAllLines(pCSVFileName, System.Text.Encoding.Default)), p列タイトル)
     End Function
     Function SetData(ByRef pCSV As String, Optional ByVal p列タイトル As String = "") As Integer
         Return _SetDateFmCSV(pCSV, p列タイトル)

@@ -26,4 +26,33 @@ Public Class ClsTablePrintTests
         Assert.Equal(6, pages.Count)
     End Sub
 
+    Private Const OrdersCsv As String = "Code,品名,数量" & vbCrLf & "A01,りんご,3" & vbCrLf & "A02,みかん,12" & vbCrLf & "B10,ぶどう,7"
+
+    <Fact>
+    Public Sub CsvFileAndCsvTextGiveTheSameTableTitledByTheFileName()
+        Dim file = IO.Path.Combine(IO.Path.GetTempPath(), "果物の注文.csv")
+        IO.File.WriteAllText(file, OrdersCsv & vbCrLf, Text.Encoding.Default)
+        Dim fromFile As New TablePrint.ClsTablePrint("", "")
+        Dim fromText As New TablePrint.ClsTablePrint("", "")
+
+        Assert.Equal(3, fromFile.SetDataFmCSVFile(file))
+        Assert.Equal(3, fromText.SetData(OrdersCsv))
+
+        Dim rows = GetField(Of String())(fromFile, "_rows")
+        Assert.Equal({"A01~!りんご~!3", "A02~!みかん~!12", "B10~!ぶどう~!7"}, rows)
+        Assert.Equal(rows, GetField(Of String())(fromText, "_rows"))
+        Assert.Equal({"Code", "品名", "数量"}, GetField(Of TablePrint.ClsTablePrint.表列Type())(fromFile, "_cols").Select(Function(c) c.列タイトル))
+        PrintPages(fromFile)
+        Assert.Equal("果物の注文", GetField(Of String)(fromFile, "_tableTitle"))
+    End Sub
+
+    <Fact>
+    Public Sub MissingCsvFileEndsInMinusOneAndAMessage()
+        Dim tp As New TablePrint.ClsTablePrint("", "")
+        Dim result As Integer
+        Dim messages = WithDialogs(Sub() result = tp.SetDataFmCSVFile("/no/such/file.csv"))
+        Assert.Equal(-1, result)
+        Assert.Contains("/no/such/file.csv", TextOf(Assert.Single(messages)))
+    End Sub
+
 End Class
