@@ -1116,7 +1116,7 @@ Public Class ClsTablePrint
             Case cTypeC
                 ' An empty C cell stays empty and adds nothing to the total.
                 If pS.Trim = "" Then Return ""
-                dblD = _AtCom.atCInt(pS)
+                dblD = Val(_AtCom.at前数字のみ取り出し(pS))
                 If prtType.SumFG = 1 Then
                     prtType.合計 += dblD
                 End If
@@ -1752,6 +1752,8 @@ Public Class ClsTablePrint
             dr = p表.Rows(pNo)
             ' DBNull becomes "0" for every column type, text included.
             If IsDBNull(dr.Item(lngC)) Then strCol = "0" Else strCol = dr.Item(lngC).ToString
+            ' A date goes on as yyyymmdd, the form that a D column prints as yyyy/mm/dd.
+            If TypeOf dr.Item(lngC) Is DateTime Then strCol = CDate(dr.Item(lngC)).ToString("yyyyMMdd")
             strs(lngC) = strCol
         Next
 

@@ -73,6 +73,8 @@ Public Class DatabaseTests
             Dim grid = Find(Of DataGridView)(form, "dgv")
             Assert.Equal(8, grid.Rows.Count)
             Assert.Equal(OrderIdsInOrder, Rows(tp).Select(Function(r) r(0)))
+            ' The DataTable's date column is a D column, printed as a date.
+            Assert.Equal("2026/07/12", Rows(tp)(0)(6))
             Assert.Single(RenderDocument(doc))
 
             grid.CurrentCell = grid(0, 0)
