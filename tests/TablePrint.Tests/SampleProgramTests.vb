@@ -5,6 +5,53 @@ Imports TablePrint
 ''' </summary>
 Public Class SampleProgramTests
 
+    ''' <summary>
+    ''' Opens 印刷設定 from the window, notes what the dialog shows (landscape, paper, column
+    ''' width, font size, left margin), lets change edit it and presses the button, answering Yes
+    ''' to the question whether to close.
+    ''' </summary>
+    Private Shared Function PrintSettings(form As Form, change As Action(Of Form), button As String) As String()
+        Dim shown As String() = Nothing
+        WithDialogs(Sub() Find(Of Button)(form, "btn印刷設定").PerformClick(),
+                    Sub(f)
+                        If f.Name <> "FrmTablePrint印刷設定" Then Answer(f, DialogResult.Yes) : Return
+                        shown = {Find(Of CheckBox)(f, "chk用紙方向横").Checked.ToString, Find(Of ComboBox)(f, "cmb用紙サイズ").Text,
+                                 Find(Of TextBox)(f, "txt最大列文字数").Text, Find(Of TextBox)(f, "txtFontSizeData").Text, Find(Of TextBox)(f, "txtMargin紙Area左横").Text}
+                        change(f)
+                        Find(Of Button)(f, button).PerformClick()
+                    End Sub)
+        Return shown
+    End Function
+
+    <Fact>
+    Public Sub PrintSettingsAreSavedShownAgainReloadedOrLeftAlone()
+        Try
+            Using form = OpenSample()
+                Dim tp = GetField(Of ClsTablePrint)(form, "_TablePrint")
+                Dim shown = PrintSettings(form, Sub(f)
+                                                    Find(Of CheckBox)(f, "chk用紙方向横").Checked = False
+                                                    Find(Of ComboBox)(f, "cmb用紙サイズ").SelectedIndex = ClsTablePrint.c用紙A3
+                                                    Find(Of TextBox)(f, "txt最大列文字数").Text = "20"
+                                                    Find(Of TextBox)(f, "txtFontSizeData").Text = "12"
+                                                    Find(Of TextBox)(f, "txtMargin紙Area左横").Text = "10"
+                                                End Sub, "btnOK")
+                Assert.Equal({"True", "A4", "30", "10", "8"}, shown)
+                Const saved As String = "用紙=A3,用紙方向=縦,FontSize=12,少数桁数=0,行高=4,列最大文字数=20,上=8,下=7,左=10,右=7,"
+                Assert.Equal(saved, tp.PaperSettings)
+                Assert.Equal(saved, New ClsTablePrint("", "").PaperSettings)
+
+                shown = PrintSettings(form, Sub(f) Find(Of TextBox)(f, "txt最大列文字数").Text = "25", "btn設定を戻す")
+                Assert.Equal({"False", "A3", "20", "12", "10"}, shown)
+                Assert.Equal(saved, tp.PaperSettings)
+                tp.最大列幅文字数 = 22
+                PrintSettings(form, Sub(f) Find(Of TextBox)(f, "txt最大列文字数").Text = "40", "btnキャンセル")
+                Assert.Equal(22, tp.最大列幅文字数)
+            End Using
+        Finally
+            Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Drarozo\Reg", False)
+        End Try
+    End Sub
+
     <Fact>
     Public Sub StartOpensTheWindowInTheTrialWithTheDatabaseOpen()
         Dim messages As List(Of Form) = Nothing

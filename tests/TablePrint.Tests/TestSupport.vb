@@ -39,9 +39,12 @@ Friend Module TestSupport
         Dim seen As New List(Of Form)
         Dim before As List(Of Form) = Application.OpenForms.Cast(Of Form)().ToList()
         If onDialog Is Nothing Then onDialog = Sub(f) f.Close()
+        Dim clock = Diagnostics.Stopwatch.StartNew()
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                       ' A window still open after 20 seconds was not handled: close it, so the test fails rather than waits.
+                                       If clock.Elapsed.TotalSeconds > 20 AndAlso Not before.Contains(f) Then f.Close()
                                        If f.Visible AndAlso Not before.Contains(f) AndAlso Not seen.Contains(f) Then
                                            seen.Add(f)
                                            f.BeginInvoke(Sub() onDialog(f))
@@ -55,10 +58,11 @@ Friend Module TestSupport
     End Function
 
     ''' <summary>
-    ''' Presses the button that gives the answer on a message box.
+    ''' Presses the button that gives the answer on a message box (Mono's Yes button is known by
+    ''' its text only).
     ''' </summary>
     Public Sub Answer(box As Form, answer As DialogResult)
-        Dim button As Button = AllControls(box).OfType(Of Button)().First(Function(b) b.DialogResult = answer)
+        Dim button As Button = AllControls(box).OfType(Of Button)().First(Function(b) b.DialogResult = answer OrElse b.Text = answer.ToString())
         button.PerformClick()
     End Sub
 
