@@ -53,6 +53,35 @@ Public Class SampleProgramTests
     End Sub
 
     <Fact>
+    Public Sub ColumnFormatDialogBuildsShowsAndCopiesTheFormatThenClears()
+        Using form = OpenSample()
+            Dim made As String = "", cleared As String = ""
+            Dim copied As String = Nothing
+            Dim dialogs = WithDialogs(Sub() Find(Of Button)(form, "btn列書式作成").PerformClick(),
+                                      Sub(f)
+                                          Find(Of ComboBox)(f, "Cmb列番号00").Text = "1"
+                                          Find(Of ComboBox)(f, "CmbDataType00").Text = "文字"
+                                          Find(Of ComboBox)(f, "Cmb列番号01").Text = "3"
+                                          Find(Of ComboBox)(f, "CmbDataType01").Text = "通貨"
+                                          Find(Of CheckBox)(f, "Chk合計01").Checked = True
+                                          Find(Of ComboBox)(f, "Cmb少数桁数01").Text = "2"
+                                          Find(Of ComboBox)(f, "Cmb列番号03").Text = "5"
+                                          Find(Of ComboBox)(f, "CmbDataType03").Text = "JAN13"
+                                          Find(Of Button)(f, "btn作成").PerformClick()
+                                          made = Find(Of TextBox)(f, "TxtAns").Text
+                                          copied = Clipboard.GetText()
+                                          Find(Of Button)(f, "btn画面クリア").PerformClick()
+                                          cleared = Find(Of TextBox)(f, "TxtAns").Text & Find(Of ComboBox)(f, "Cmb列番号01").Text & Find(Of ComboBox)(f, "Cmb少数桁数01").Text
+                                          Find(Of Button)(f, "btn終了").PerformClick()
+                                      End Sub)
+            Assert.Equal("列フォーマット作成", Assert.Single(dialogs).Text)
+            Assert.Equal("""1/S, 3/C/1/2, 5/B13""", made)
+            Assert.Equal(made, copied)
+            Assert.Equal("0", cleared)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub StartOpensTheWindowInTheTrialWithTheDatabaseOpen()
         Dim messages As List(Of Form) = Nothing
         Using form = OpenSample(messages)
