@@ -360,12 +360,12 @@ Partial Public Class CommonUtilities
         Next
         pArr = pSrc.Split(","c)
         For i = 0 To pArr.Length - 1
-            ' Blank entries are skipped, and indexes outside the checked range are ignored instead
+            ' Blank entries are skipped, and indexes outside 0 to size - 1 are ignored instead
             ' of raising an error. A repeated index sets the same flag again. Example: "0,2" with
             ' size 5 gives {1,0,1,0,0}.
             If pArr(i).Trim <> "" Then
                 pWI = atCInt(pArr(i))
-                If pWI >= 0 And pWI < pIntArr.Length - 1 Then
+                If pWI >= 0 And pWI <= pIntArr.Length - 1 Then
                     pIntArr(pWI) = 1
                 End If
             End If

@@ -211,7 +211,7 @@ Partial Public Class CommonUtilities
                 aRslt(i) = 0
             Next
 
-            For j = 1 To pDt.Rows.Count - 1
+            For j = 0 To pDt.Rows.Count - 1
                 For i = 0 To aRslt.Length - 1
                     ' DBNull counts as width 0; other cells are measured after trimming.
                     If IsDBNull(pDt.Rows(j).Item(i)) = True Then

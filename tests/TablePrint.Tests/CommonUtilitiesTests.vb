@@ -20,4 +20,66 @@ Public Class CommonUtilitiesTests
         Assert.Equal("", _com.VB6IniFileReadFullPath(ini, "NoSection", "Port"))
     End Sub
 
+    <Fact>
+    Public Sub NumbersNullsAndShiftJisWidthsAreReadPaddedAndCut()
+        Assert.Equal(12, _com.atCInt(" 12 "))
+        Assert.Equal(-1234, _com.atCInt("-1,234kg"))
+        Assert.Equal(0, _com.atCInt("abc"))
+        Assert.Equal(0, _com.atCInt(CType(Nothing, String)))
+        Assert.Equal(8, _com.atCInt(7.6))
+        Assert.Equal("", _com.atNull補正(DBNull.Value))
+        Assert.Equal(5, _com.atNull補正(5))
+
+        Assert.Equal(4, _com.atGetLengthSJis("aあｱ"))
+        Assert.Equal("a", _com.atCutString("aあb", 2, Nothing))
+        Assert.Equal("柿の木 ", _com.atPadright("柿の木", 7))
+        Assert.Equal("ab  ", _com.at後空白("ab", 4))
+        Assert.Equal("あいう", _com.at後空白("あいう", 4))
+        Assert.Equal("ＡＢＣ商", _com.at会社敬称取除("株式会社ＡＢＣ商事", 9))
+        Assert.Equal({1, 0, 0, 0, 1}, _com.at項目フラグ配列作成("0, 4,7", 5))
+
+        Dim table As New DataTable
+        table.Columns.Add("品名")
+        table.Columns.Add("数量", GetType(Integer))
+        table.Rows.Add("りんごジュース", 12345)
+        table.Rows.Add("茶", DBNull.Value)
+        Assert.Equal({14, 5}, _com.atDtGetColMaxSize(table))
+    End Sub
+
+    <Fact>
+    Public Sub DatesGiveTheFirstAndLastDayOfTheMonth()
+        Assert.Equal(20240201, _com.at月初日月末日取得(20240215, 0))
+        Assert.Equal(20240229, _com.at月初日月末日取得(20240215, 1))
+        Assert.Equal(20231231, _com.at月初日月末日取得(20231205, 1))
+        Assert.Equal(CInt(Date.Today.ToString("yyyyMMdd")), _com.GetNowDateInt())
+        Assert.Equal(20060813, _com.atDateStrToInt("8/13/2006", 0))
+    End Sub
+
+    <Fact>
+    Public Sub RandomStringsHaveLengthsFromMinToMaxInLowerCase()
+        Dim made = Enumerable.Range(0, 300).Select(Function(i) _com.atRandomString(1, 2)).ToList()
+        Assert.Equal({1, 2}, made.Select(Function(s) s.Length).Distinct().OrderBy(Function(n) n))
+        Dim letters = String.Concat(made)
+        Assert.All(letters, Sub(c) Assert.InRange(c, "a"c, "z"c))
+        Assert.Contains("z", letters)
+    End Sub
+
+    <Fact>
+    Public Sub ComputerIdIsTheLargestMacAddressOrTheMachineName()
+        Dim id = _com.GetComputerID()
+        Assert.Equal(id, _com.GetComputerID())
+        Assert.True(Text.RegularExpressions.Regex.IsMatch(id, "^[0-9A-F]{12}$") OrElse id = SystemInformation.ComputerName, id)
+    End Sub
+
+    <Fact>
+    Public Sub SelectedColumnsOfTheGridAreLightYellowAndTheOthersWhite()
+        Dim grid As New DataGridView
+        grid.Columns.Add("a", "A") : grid.Columns.Add("b", "B") : grid.Columns.Add("c", "C")
+        Dim dgv As New ClsAtDGVCSVCom
+        Dim selected() As ClsAtDGVCSVCom.DGCSV_汎用一覧選択type = Nothing
+        Assert.Equal(1, dgv.汎用一覧選択構文解析(selected, "1~0~select x~y"))
+        dgv.汎用一覧選択列タイトル色設定(grid, selected)
+        Assert.Equal({Color.White, Color.LightYellow, Color.White}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.DefaultCellStyle.BackColor))
+    End Sub
+
 End Class
