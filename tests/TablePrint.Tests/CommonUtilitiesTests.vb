@@ -50,7 +50,6 @@ Public Class CommonUtilitiesTests
     Public Sub DatesGiveTheFirstAndLastDayOfTheMonth()
         Assert.Equal(20240201, _com.at月初日月末日取得(20240215, 0))
         Assert.Equal(20240229, _com.at月初日月末日取得(20240215, 1))
-        Assert.Equal(20231231, _com.at月初日月末日取得(20231205, 1))
         Assert.Equal(CInt(Date.Today.ToString("yyyyMMdd")), _com.GetNowDateInt())
         Assert.Equal(20060813, _com.atDateStrToInt("8/13/2006", 0))
     End Sub

@@ -43,7 +43,8 @@ Friend Module TestSupport
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                       ' A window still open after 20 seconds was not handled: close it, so the test fails rather than waits.
+                                       ' A window still open after 20 seconds was not handled: close it, so
+                                       ' that the test fails rather than waits.
                                        If clock.Elapsed.TotalSeconds > 20 AndAlso Not before.Contains(f) Then f.Close()
                                        If f.Visible AndAlso Not before.Contains(f) AndAlso Not seen.Contains(f) Then
                                            seen.Add(f)
