@@ -78,15 +78,14 @@ static int find_key(char **lines, int from, int to, const char *key, char **valu
 
 int WritePrivateProfileStringA(const char *section, const char *key, const char *value, const char *file)
 {
-    char *lines[MAX_LINES + 2], *path = unix_path(file), entry[8192];
+    char *lines[MAX_LINES + 2], *path = unix_path(file), entry[8192], header[8192];
     int n = read_lines(path, lines), end, at, i;
     int start = find_section(lines, n, section, &end);
     FILE *f;
     snprintf(entry, sizeof entry, "%s=%s", key, value ? value : "");
     if (start < 0) {
-        snprintf(entry, sizeof entry, "[%s]", section);
-        lines[n++] = strdup(entry);
-        snprintf(entry, sizeof entry, "%s=%s", key, value ? value : "");
+        snprintf(header, sizeof header, "[%s]", section);
+        lines[n++] = strdup(header);
         lines[n++] = strdup(entry);
     } else if ((at = find_key(lines, start + 1, end, key, NULL)) >= 0) {
         free(lines[at]);

@@ -1,23 +1,23 @@
 Public Class ClsTablePrintTests
 
     ''' <summary>
-    ''' The sample's 50 rows of 14 columns, as FrmTest印刷 holds them.
+    ''' Starts a table of the sample's 14 titles with the column format, and gives it the sample's
+    ''' 50 rows as FrmTest印刷 does.
     ''' </summary>
-    Private Shared Function SampleForm() As TestTablePrint_Barcode.FrmTest印刷
-        Return New TestTablePrint_Barcode.FrmTest印刷
-    End Function
-
-    <Fact>
-    Public Sub CsvRowsPrintOverPagesDownAndAcross()
-        Dim sample = SampleForm()
+    Private Shared Function SampleRows(format As String) As TablePrint.ClsTablePrint
+        Dim sample As New TestTablePrint_Barcode.FrmTest印刷
         Dim tp As New TablePrint.ClsTablePrint("", "")
-        tp.印刷初期化(sample.TestTitle, "")
-        tp.印刷列フォーマット("")
+        tp.印刷初期化(sample.TestTitle, format)
         tp.用紙設定 = "行高=5"
         For i As Integer = 0 To 49
             tp.SetDataFmCSV(CType(GetField(Of Object)(sample, "TestData" & i.ToString("00")), String()))
         Next
+        Return tp
+    End Function
 
+    <Fact>
+    Public Sub CsvRowsPrintOverPagesDownAndAcross()
+        Dim tp = SampleRows("")
         Dim pages = PrintPages(tp)
 
         ' 35 rows fit on a page, so 2 pages down; the 14 columns need 3 pages across.
@@ -28,12 +28,7 @@ Public Class ClsTablePrintTests
 
     <Fact>
     Public Sub SumColumnsPrintATotalRowAndDateColumnsPrintAsDates()
-        Dim sample = New TestTablePrint_Barcode.FrmTest印刷
-        Dim tp As New TablePrint.ClsTablePrint("", "")
-        tp.印刷初期化(sample.TestTitle, "2/I/1, 3/C/1/2")
-        For i As Integer = 0 To 49
-            tp.SetDataFmCSV(CType(GetField(Of Object)(sample, "TestData" & i.ToString("00")), String()))
-        Next
+        Dim tp = SampleRows("2/I/1, 3/C/1/2")
         PrintPages(tp)
         Dim rows = GetField(Of String())(tp, "_rows")
         ' 50 rows and the total row: 1000 + 49 × 1, and 1234.46 + 49 × 12.34 with 2 decimals.
