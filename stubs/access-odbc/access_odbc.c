@@ -8,7 +8,7 @@
 #include <sql.h>
 #include <sqlext.h>
 
-#define SQLITE_DRIVER "/usr/lib/x86_64-linux-gnu/odbc/libsqlite3odbc.so"
+/* SQLITE_DRIVER, the SQLite driver's full path, is handed in by build.sh. */
 
 typedef SQLRETURN (*connect_fn)(SQLHDBC, SQLHWND, SQLCHAR *, SQLSMALLINT, SQLCHAR *, SQLSMALLINT, SQLSMALLINT *, SQLUSMALLINT);
 
