@@ -45,6 +45,7 @@ Public Class ClsTablePrint
     ''' </summary>
     Dim _rows() As String = New String(-1) {}  '印刷用配列データ
     Dim _rowLast As Integer = -1
+    Dim _sumRowAdded As Boolean = False   '合計行を_rowsの最後に追加済みかどうか
     Dim _tableTitle As String = ""
     Dim _printDateFg As Boolean = True
     Private Const cRowGapTopDefault As Integer = 3
@@ -914,6 +915,7 @@ Public Class ClsTablePrint
         Dim lngL As Integer = 0
         Dim perStr As String = ""
         _rowLast = -1
+        _sumRowAdded = False
         ReDim _cols(pStrs.Length - 1)
         Call _ColAlignDataTypeSumFgクリア(_cols)
         For lngL = 0 To pStrs.Length - 1
@@ -1073,6 +1075,7 @@ Public Class ClsTablePrint
         intMaxLen = 0
         _rowLast = _rowLast + 1
         ReDim Preserve _rows(_rowLast)
+        _sumRowAdded = False
         strS = ""
         For lngC = 0 To _cols.Length - 1
             If lngC > 0 Then strS += "~!"
@@ -1177,6 +1180,9 @@ Public Class ClsTablePrint
             End If
             strDD += _cols(lngC).Str合計
         Next
+        ' A total row added by an earlier print run of the same rows is replaced, not repeated.
+        If _sumRowAdded Then _rowLast -= 1
+        _sumRowAdded = True
         _rowLast = _rowLast + 1
         ReDim Preserve _rows(_rowLast)
         _rows(_rowLast) = strDD

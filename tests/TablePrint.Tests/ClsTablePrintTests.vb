@@ -35,6 +35,9 @@ Public Class ClsTablePrintTests
         Assert.Equal(51, rows.Length)
         Assert.Equal({"b", "1000", "1,234.46"}, Split(rows(0), "~!").Take(3))
         Assert.Equal({"", "1049", "1,839.12", ""}, Split(rows(50), "~!").Take(4))
+        ' Printed again, the same rows with one total row last.
+        PrintPages(tp)
+        Assert.Equal(rows, GetField(Of String())(tp, "_rows"))
 
         tp.印刷初期化("日付,数量,金額", "1/D, 2/I/0, 3/C/0/1")
         tp.SetDataFmCSV("20261201,3,1200.56")
