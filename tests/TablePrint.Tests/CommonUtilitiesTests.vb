@@ -18,6 +18,9 @@ Public Class CommonUtilitiesTests
         Assert.Equal("smtp.example.jp", _com.VB6IniFileReadFullPathCut(ini, "Mail", "Server"))
         Assert.Equal("none", _com.VB6IniFileReadFullPath(ini, "Mail", "User", "none"))
         Assert.Equal("", _com.VB6IniFileReadFullPath(ini, "NoSection", "Port"))
+
+        Assert.NotEqual(0, _com.VB6IniFileWriteFullPath(ini, "帳票", "用紙", "B4横"))
+        Assert.Equal("B4横", _com.VB6IniFileReadFullPath(ini, "帳票", "用紙"))
     End Sub
 
     <Fact>
