@@ -23,6 +23,7 @@ Public Class DotNetBarcode
         Dim formats() As ZXing.BarcodeFormat = {ZXing.BarcodeFormat.EAN_8, ZXing.BarcodeFormat.EAN_13, ZXing.BarcodeFormat.CODE_39, ZXing.BarcodeFormat.QR_CODE}
         Dim hints As New Collections.Generic.Dictionary(Of ZXing.EncodeHintType, Object)
         hints(ZXing.EncodeHintType.MARGIN) = 0
+        hints(ZXing.EncodeHintType.CHARACTER_SET) = "UTF-8"
         Dim matrix As ZXing.Common.BitMatrix = New ZXing.MultiFormatWriter().encode(text, formats(Type), 0, 0, hints)
 
         Dim barHeight As Single = height
@@ -40,12 +41,19 @@ Public Class DotNetBarcode
             moduleW = Math.Min(moduleW, moduleH)
             moduleH = moduleW
         End If
+        ' Each run of neighbouring dark modules in a row is one rectangle, so a wide bar is not split.
         For row As Integer = 0 To matrix.Height - 1
-            For col As Integer = 0 To matrix.Width - 1
-                If matrix(col, row) Then
-                    g.FillRectangle(Brushes.Black, x + col * moduleW, y + row * moduleH, moduleW, moduleH)
+            Dim col As Integer = 0
+            Do While col < matrix.Width
+                Dim runEnd As Integer = col
+                Do While runEnd < matrix.Width AndAlso matrix(runEnd, row)
+                    runEnd += 1
+                Loop
+                If runEnd > col Then
+                    g.FillRectangle(Brushes.Black, x + col * moduleW, y + row * moduleH, (runEnd - col) * moduleW, moduleH)
                 End If
-            Next
+                col = runEnd + 1
+            Loop
         Next
     End Sub
 

@@ -34,4 +34,14 @@ Public Class BarcodeTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub QrColumnWithJapaneseTextDecodesToTheCellText()
+        Dim tp As New ClsTablePrint("", "")
+        tp.印刷初期化("品名,QR", "2/QR")
+        tp.用紙設定 = "行高=20"
+        tp.SetDataFmCSV("ボルト,棚A-3 六角ボルト")
+        Dim pages = PrintPages(tp, 4)
+        Assert.Equal("棚A-3 六角ボルト", DecodeCell(pages(0), 4, tp, 1, 0).Text)
+    End Sub
+
 End Class
