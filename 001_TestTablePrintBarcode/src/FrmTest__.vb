@@ -180,6 +180,7 @@ Public Class FrmTest印刷
         Dim rtn As Integer
 
         rtn = ODBCx_GetToDT(_CnOdbc, _SQLSmp02, DataTable1)
+        If rtn < 0 Then Exit Sub '読込失敗はODBCx_GetToDTが表示済み
         dgv.DataSource = DataTable1
         dgv.AutoGenerateColumns = False
         dgv.AllowUserToAddRows = False
@@ -197,19 +198,20 @@ Public Class FrmTest印刷
     End Sub
 
     Private Function ODBCx_GetToDT(pCn As System.Data.Odbc.OdbcConnection, pSQL As String, ByRef pDataTable As System.Data.DataTable) As Integer
-        Dim DataAdapter As System.Data.Odbc.OdbcDataAdapter
+        Dim DataAdapter As System.Data.Odbc.OdbcDataAdapter = Nothing
 
         Try
             DataAdapter = New System.Data.Odbc.OdbcDataAdapter(pSQL, pCn)
             pDataTable = New System.Data.DataTable()
             DataAdapter.Fill(pDataTable)
-            If DataAdapter IsNot Nothing Then
-                DataAdapter.Dispose()
-            End If
             Return 1
         Catch ex As Exception
             MsgBox("データアダプターへの読込失敗 on ODBCx_GetToDT" & vbNewLine & pSQL & vbNewLine & ex.Message)
             Return -1
+        Finally
+            If DataAdapter IsNot Nothing Then
+                DataAdapter.Dispose()
+            End If
         End Try
     End Function
 
