@@ -215,8 +215,8 @@ Public Class ClsTablePrint
         PrintPage(e, "")
     End Sub
     ''' <summary>
-    ''' Only the objects made by _Init are disposed. Exceptions are swallowed and the flag is set
-    ''' anyway.
+    ''' The objects made by _Init are disposed, and the pens and fonts this class makes.
+    ''' Exceptions are swallowed and the flag is set anyway.
     ''' </summary>
     Public Overridable Sub Dispose(Optional ByVal disposing As Boolean = False)
         Try
@@ -224,6 +224,13 @@ Public Class ClsTablePrint
                 _printDocument.Dispose()
                 _previewDialog.Dispose()
                 Me._CtrlNew = False
+            End If
+            If Not Me._disposedValue Then
+                _penThick.Dispose() : _penThin.Dispose() : _penDot.Dispose()
+                If _titleFont Is Nothing = False Then _titleFont.Dispose()
+                If _headerFont Is Nothing = False Then _headerFont.Dispose()
+                If _smallFont Is Nothing = False Then _smallFont.Dispose()
+                If _dataFont Is Nothing = False Then _dataFont.Dispose()
             End If
             Me._disposedValue = True
         Catch ex As Exception
@@ -2081,14 +2088,15 @@ Public Class ClsTablePrint
                 Call _DataSet(strRow)
             Loop
 
-            If prs.IsClosed = False Then prs.Close()
-            If pCmd Is Nothing = False Then pCmd.Dispose()
-
         Catch ex As Exception
             MsgBox("データグリッドへの出力に失敗しました。" & " on _SetDateFmODBC" & vbCrLf & "SQL=" & pSQL & vbCrLf & ex.Message)
             If pStatusBar Is Nothing = False Then pStatusBar.Text = "データグリッドへの出力に失敗しました。" & " on _SetDateFmODBC"
             Return -1
         Finally
+            ' Released on every way out, a failed row included, so the connection takes the next
+            ' command.
+            If prs.IsClosed = False Then prs.Close()
+            If pCmd Is Nothing = False Then pCmd.Dispose()
         End Try
 
         If pStatusBar Is Nothing = False Then

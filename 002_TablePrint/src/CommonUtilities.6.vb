@@ -622,15 +622,15 @@ Partial Public Class CommonUtilities
         i = 0
 
         Try
-            ' Every item equal to p項目 as passed is removed before the trimmed value is inserted at
-            ' ptInsert. Because p項目 is ByRef, the caller's string comes back trimmed. The result
-            ' is -1 either way.
+            ' Every item equal to the trimmed p項目 is removed before it is inserted at ptInsert.
+            ' Because p項目 is ByRef, the caller's string comes back trimmed. The result is -1
+            ' either way.
+            p項目 = p項目.Trim
             For i = pCmb.Items.Count - 1 To 0 Step -1
                 If pCmb.GetItemText(pCmb.Items(i)) = p項目 Then
                     pCmb.Items.RemoveAt(i)
                 End If
             Next
-            p項目 = p項目.Trim
             pCmb.Items.Insert(ptInsert, p項目) '追加
             Return -1
 
