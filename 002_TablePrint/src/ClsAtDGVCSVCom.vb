@@ -476,7 +476,7 @@ Public Class ClsAtDGVCSVCom
                 End If
             End If
         Next
-        DGCSV_DGV_グリッドの終了設定(pDGV, CSVDataType, pFontSize <> 0)
+        DGCSV_DGV_グリッドの終了設定(pDGV, CSVDataType, True, pFontSize)
 
         ' Returns the number of CRLF-separated entries, not rows added: the title line, blank
         ' lines and a trailing empty entry all count. "a,b" & vbCrLf & "1,2" & vbCrLf splits into
@@ -536,7 +536,7 @@ Public Class ClsAtDGVCSVCom
             Next
         Else
             Dim TmpArr() As String
-            TmpArr = Split(pCSVStr(0), ",")
+            TmpArr = CSV行データ   'CSV分解済みの列タイトル
             For bkJ = 0 To 項目数 - 1
                 ColHeaderList(bkJ) = TmpArr(bkJ)
                 CSV表示順(bkJ) = (bkJ)

@@ -105,15 +105,12 @@ Public Class ClsAtRegistry
 
         'レジストリキーを開く
         Try
-            Dim objRKey As Microsoft.Win32.RegistryKey
             ' CreateSubKey creates every missing level of the path, so a write never fails just
             ' because the parent keys do not exist yet.
-            objRKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(FullKeyName, RegistryKeyPermissionCheck.ReadWriteSubTree)
-            'レジストリキーの値を書き込む
-            objRKey.SetValue(pSetValueName, plocation)
-
-
-            objRKey.Close()
+            Using objRKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(FullKeyName, RegistryKeyPermissionCheck.ReadWriteSubTree)
+                'レジストリキーの値を書き込む
+                objRKey.SetValue(pSetValueName, plocation)
+            End Using
             Return 1 '成功
 
         Catch ex As Exception
@@ -352,7 +349,7 @@ Public Class ClsAtRegistry
             objRKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(strTopkey, True)
 
 
-            objRKey.DeleteSubKeyTree(strDellKey)
+            objRKey.DeleteSubKeyTree(strDellKey, False)
             '閉じる
             objRKey.Close()
 
@@ -365,13 +362,13 @@ Public Class ClsAtRegistry
 
 
     Public Sub AtRegistryDeleteApp(ByVal pAppName As String)
-        Dim FullKey As String = Me.RegKEY_CURRENT_USER & pAppName
+        Dim FullKey As String = Me.RegKEY_CURRENT_USER
         Try
             Dim objRKey As Microsoft.Win32.RegistryKey
             objRKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FullKey, True)
 
 
-            objRKey.DeleteSubKeyTree(pAppName)
+            objRKey.DeleteSubKeyTree(pAppName, False)
             '閉じる
             objRKey.Close()
 
@@ -381,14 +378,14 @@ Public Class ClsAtRegistry
     End Sub
 
     Public Sub AtRegistryDeleteMod(ByVal pAppName As String, ByVal pModName As String)
-        Dim FullKey As String = Me.RegKEY_CURRENT_USER & pAppName & "\" & pModName.Trim
+        Dim FullKey As String = Me.RegKEY_CURRENT_USER & pAppName
 
         Try
             Dim objRKey As Microsoft.Win32.RegistryKey
             objRKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FullKey, True)
 
 
-            objRKey.DeleteSubKeyTree(pModName)
+            objRKey.DeleteSubKeyTree(pModName.Trim, False)
             '閉じる
             objRKey.Close()
 
@@ -407,7 +404,7 @@ Public Class ClsAtRegistry
             objRKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FullKey, True)
 
 
-            objRKey.DeleteSubKeyTree(pSubName)
+            objRKey.DeleteSubKeyTree(pSubName, False)
             '閉じる
             objRKey.Close()
 
@@ -422,9 +419,10 @@ Public Class ClsAtRegistry
 
 
         Dim objRKey As Microsoft.Win32.RegistryKey
-        ' There is no Try here. If the key is missing, OpenSubKey returns Nothing and the next
-        ' line throws. The False argument makes a missing value name harmless.
+        ' There is no Try here. A missing key leaves nothing to delete, and the False argument
+        ' makes a missing value name harmless.
         objRKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey(FullKey, True)
+        If objRKey Is Nothing Then Exit Sub
 
 
         objRKey.DeleteValue(pDelValueName, False)

@@ -1583,7 +1583,7 @@ Public Class ClsTablePrint
                         e.Graphics.DrawString(CStr(_1行内一列内容出力(strCols(intCol), _cols(intCol).列印刷文字数, _cols(intCol).ColAlign)), _dataFont, Brushes.Black, _cols(intCol).印刷開始位置, intRowTop + _rowGapTop)
                 End Select
                 '列の枠線
-                If _sumRow And intEndRow = _rows.Length - 1 And intCol = intEndRow Then
+                If _sumRow And intEndRow = _rows.Length - 1 And intRow = intEndRow Then
                     e.Graphics.DrawLine(_penThin, _cols(intCol).印刷開始位置, intRowTop, _cols(intCol).印刷開始位置, intRowBottom)
                 ElseIf _Col枠線を引いてよいかどうかの判定(_cols, intCol, intStartCol) Then
                     e.Graphics.DrawLine(_penThin, _cols(intCol).印刷開始位置, intRowTop, _cols(intCol).印刷開始位置, intRowBottom)
@@ -2118,7 +2118,7 @@ Public Class ClsTablePrint
         Dim strRows() As String = New String(-1) {}
         Dim intIdx As Integer = 0
         If pCSV.Trim = "" Then Return 0
-        strs = Split(pCSV, vbCrLf)
+        strs = Split(pCSV.TrimEnd(ControlChars.Cr, ControlChars.Lf), vbCrLf)    '末尾の改行は空行にしない
         If p列タイトル = "" Then
             _colTitles = strs(0)
             intIdx = 1

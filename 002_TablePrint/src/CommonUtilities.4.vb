@@ -125,7 +125,7 @@ Partial Public Class CommonUtilities
         ' it are scanned.
         n = SQL.IndexOf(" ")
         SQL = atStrLeftDell(SQL, n).Trim()
-        SQL = " " & SQL  '左空白
+        SQL = " " & SQL & " "  '左右空白: a keyword at the very end is found too
 
         '危険な単語が含まれているか判断
         n = InStr(SQL, " CREATE ")
@@ -162,6 +162,11 @@ Partial Public Class CommonUtilities
         If n > 0 Then
             p危険FG = True
             x更新可能理由 = x更新可能理由 & " 含(EXECUTE)"
+        End If
+        n = InStr(SQL, " EXEC ")
+        If n > 0 Then
+            p危険FG = True
+            x更新可能理由 = x更新可能理由 & " 含(EXEC)"
         End If
         n = InStr(SQL, " SP_RENAME ")
         If n > 0 Then
@@ -373,6 +378,11 @@ Partial Public Class CommonUtilities
         If n > 0 Then
             rFG = True
             p危険理由 = p危険理由 & " 含(EXECUTE)"
+        End If
+        n = InStr(pInStr, " EXEC ")
+        If n > 0 Then
+            rFG = True
+            p危険理由 = p危険理由 & " 含(EXEC)"
         End If
         n = InStr(pInStr, " SP_RENAME ")
         If n > 0 Then
@@ -764,14 +774,16 @@ Partial Public Class CommonUtilities
         Dim sh2 As Integer
         Dim tmp As String
 
+        pConnectionString = AtSQL_接続文字列整形(pConnectionString) 'SQLTTTTTTTTTTTT::接続文字列　の「SQLTTTTTTTTTTTT::」を消去
         tmp = pConnectionString.ToUpper
-        tmp = AtSQL_接続文字列整形(tmp) 'SQLTTTTTTTTTTTT::接続文字列　の「SQLTTTTTTTTTTTT::」を消去
-        ' PROVIDER is matched case-insensitively; without it, the input is returned unchanged.
+        ' PROVIDER is matched case-insensitively; without it, the input is returned without its
+        ' label and outer blanks. The positions found in tmp hold for pConnectionString.
         sh = tmp.IndexOf("PROVIDER")
         If sh < 0 Then
             Return pConnectionString
         End If
         sh2 = tmp.IndexOf(";"c, sh)
+        If sh2 < 0 Then sh2 = tmp.Length - 1 'Provider が最後の項目
         Return atStrMidDell(pConnectionString, sh, sh2)
 
     End Function

@@ -795,7 +795,7 @@ Partial Public Class CommonUtilities
 
         ' Removes one pair of surrounding double quotes only. Doubled quotes inside are not
         ' unescaped.
-        If atStrLeft(pStr, 1) = """" And atStrRight(pStr, 1) = """" Then
+        If pStr.Length >= 2 And atStrLeft(pStr, 1) = """" And atStrRight(pStr, 1) = """" Then
             Return pStr.Substring(1, pStr.Length - 2)
         End If
         Return pStr

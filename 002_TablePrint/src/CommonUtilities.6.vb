@@ -184,7 +184,7 @@ Partial Public Class CommonUtilities
         pWStr2 = at項目分解(pSrc, p区切文字列)
         ' Array.Sort on strings compares with the current culture, so the order follows culture
         ' rules rather than character codes.
-        Array.Sort(pWStr2)
+        If pWStr2 IsNot Nothing Then Array.Sort(pWStr2)
         ' at項目結合 trims every item, so the sorted result also loses spaces around items.
         pWStr1 = at項目結合(pWStr2, p区切文字列)
         Return pWStr1
@@ -397,7 +397,7 @@ Partial Public Class CommonUtilities
         ' copies of the new item are dropped. The result is a new array. Example: {"b","a","c"}
         ' plus "a" with pMax 2 gives {"a","b"}.
         If pTopFG = True Then
-            ReDim tmpArray(0)
+            ReDim tmpArray(-1)
             pWI = 0
             If Not pAddStr = "" Then
                 ReDim Preserve tmpArray(pWI)
@@ -423,7 +423,7 @@ Partial Public Class CommonUtilities
                     ReDim Preserve tmpArray(pWI)
                     tmpArray(pWI) = pStr(i).Trim
                     pWI = pWI + 1
-                    If pMax > 0 And pMax <= pWI - 1 Then
+                    If pMax > 0 And pMax <= pWI + If(pAddStr = "", 0, 1) Then
                         Exit For
                     End If
                 End If
@@ -451,7 +451,7 @@ Partial Public Class CommonUtilities
         End If
         pDelStr = pDelStr.Trim
         pWI = 0
-        ReDim tmpArray(0)
+        ReDim tmpArray(-1)
         For i = 0 To pStr.Length - 1
             If Not (pDelStr = pStr(i).Trim) And Not (pStr(i).Trim = "") Then
                 ReDim Preserve tmpArray(pWI)
@@ -483,7 +483,7 @@ Partial Public Class CommonUtilities
         End If
         pDelStr = pDelStr.Trim
         pWI = 0
-        ReDim tmpArray(0)
+        ReDim tmpArray(-1)
         ' Unlike atArrDel, this writes the filtered list back into the caller's array. The
         ' returned index is the last original position that was matched or blank among those
         ' scanned before pMax stopped the loop, or -1.
@@ -512,7 +512,7 @@ Partial Public Class CommonUtilities
         tmpArray = {}
         pWI = 0
         pWI = 0
-        ReDim tmpArray(0)
+        ReDim tmpArray(-1)
         ' An index outside the array removes nothing. The remaining entries are trimmed and
         ' limited to pMax when pMax is above 0.
         For i = 0 To pStr.Length - 1
@@ -649,8 +649,8 @@ Partial Public Class CommonUtilities
             If p空AddFG = False And p項目 = "" Then
                 Exit Sub
             End If
-            ' The scan stops at index 1, so only entries at index 1 or later block a repeat.
-            For i = pCmb.Items.Count - 1 To 1 Step -1
+            ' Every entry, the first included, blocks a repeat.
+            For i = pCmb.Items.Count - 1 To 0 Step -1
                 If pCmb.GetItemText(pCmb.Items(i)) = p項目 Then
                     Exit Sub
                 End If

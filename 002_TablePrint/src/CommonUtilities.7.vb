@@ -236,7 +236,7 @@ Partial Public Class CommonUtilities
     Public Function atGetOSVersion(ByRef pOSStr As String) As Integer
         pOSStr = My.Computer.Info.OSFullName
         Dim aOsVer As Integer
-        aOsVer = My.Computer.Info.OSVersion
+        aOsVer = New Version(My.Computer.Info.OSVersion).Major '"10.0.19045.0" → 10
         Return aOsVer
     End Function
 

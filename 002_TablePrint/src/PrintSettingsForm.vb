@@ -83,7 +83,8 @@ Class PrintSettingsForm
         If MessageBox.Show("閉じますか?", "確認",
                               MessageBoxButtons.YesNo
                                             ) = DialogResult.No Then
-            ' Answering No keeps the dialog open.
+            ' Answering No keeps the dialog open, and a later close from the title bar is a cancel.
+            _result = 0
             e.Cancel = True
             Exit Sub
         End If
@@ -91,10 +92,10 @@ Class PrintSettingsForm
 
     End Sub
     Private Sub OkButton_Click(sender As System.Object, e As System.EventArgs) Handles OkButton.Click
-        _marginLeft = _converter.atCInt(MarginLeftTextBox.Text) * 4
-        _marginRight = _converter.atCInt(MarginRightTextBox.Text) * 4
-        _marginTop = _converter.atCInt(MarginTopTextBox.Text) * 4
-        _marginBottom = _converter.atCInt(MarginBottomTextBox.Text) * 4
+        _marginLeft = _converter.atCInt(Val(MarginLeftTextBox.Text) * 4)
+        _marginRight = _converter.atCInt(Val(MarginRightTextBox.Text) * 4)
+        _marginTop = _converter.atCInt(Val(MarginTopTextBox.Text) * 4)
+        _marginBottom = _converter.atCInt(Val(MarginBottomTextBox.Text) * 4)
 
         _isLandscape = LandscapeCheckBox.Checked
 

@@ -90,7 +90,9 @@ Module TablePrintHelpers
                             Data.Length - (ptNow + atMark.Length))
             Data = btmMae + Chr + btmAfter
             ' 連結 
-            ptNow = Data.IndexOf(atMark, System.StringComparison.OrdinalIgnoreCase)
+            ' The search goes on after the inserted text, so a replacement that contains atMark
+            ' is not replaced again.
+            ptNow = Data.IndexOf(atMark, ptNow + Chr.Length, System.StringComparison.OrdinalIgnoreCase)
         Loop
         ' ループの最後 
         Return Data
@@ -333,7 +335,7 @@ Module TablePrintHelpers
     Public Function UnquoteString(ByVal s As String) As String
         ' Only one pair of enclosing quotes is removed; doubled quotes inside are left as they
         ' are.
-        If LeftChars(s, 1) = """" And RightChars(s, 1) = """" Then
+        If s.Length >= 2 And LeftChars(s, 1) = """" And RightChars(s, 1) = """" Then
             Return s.Substring(1, s.Length - 2)
         End If
         Return s
@@ -774,11 +776,11 @@ continue1:
             ' CreateSubKey opens the key or creates it along with any missing parents. SetValue
             ' picks the value kind from the object's type, e.g. String as a string and Integer as
             ' a DWORD.
-            Dim cuKey As Microsoft.Win32.RegistryKey =
+            Using cuKey As Microsoft.Win32.RegistryKey =
                 Microsoft.Win32.Registry.CurrentUser.CreateSubKey(sSubKey,
                                   Microsoft.Win32.RegistryKeyPermissionCheck.ReadWriteSubTree)
-            cuKey.SetValue(sKey, vData)
-            cuKey.Close()
+                cuKey.SetValue(sKey, vData)
+            End Using
             ' Returns 1 on success and -1 after showing the error; no exception leaves this
             ' function.
             Return 1

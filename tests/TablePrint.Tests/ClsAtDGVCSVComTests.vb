@@ -33,6 +33,18 @@ Public Class ClsAtDGVCSVComTests
     End Sub
 
     <Fact>
+    Public Sub QuotedTitlesKeepTheirCommasAndTheCallersFontSizeIsUsed()
+        Dim grid = NewGrid()
+        Assert.Equal(2, _csv.CSV_ToDGV_FmCSVString(grid, """品名"",""金額, 円""" & vbCrLf & """りんご"",""1200"""))
+        Assert.Equal({"品名", "金額, 円"}, grid.Columns.Cast(Of DataGridViewColumn)().Select(Function(c) c.HeaderText))
+        Assert.Equal({"りんご,1200"}, Cells(grid))
+
+        Dim sized = NewGrid()
+        Assert.Equal(4, _csv.DGCSV_ToDGV_FmCSVString(sized, {}, {}, {}, FruitCsv, 1, 1, 1, Nothing, 12))
+        Assert.Equal(12, sized.Font.Size)
+    End Sub
+
+    <Fact>
     Public Sub ColumnTypesAreInferredFromTheValues()
         Assert.Equal("D", _csv.文字配列データ型推定({"20261201", "20270115"}))
         Assert.Equal("H", _csv.文字配列データ型推定({"12345678", "19700101"}))

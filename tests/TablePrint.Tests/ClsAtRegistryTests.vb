@@ -30,6 +30,14 @@ Public Class ClsAtRegistryTests
                 Dim screen = SystemInformation.WorkingArea
                 Assert.Equal(New Rectangle((screen.Width - 500) \ 2, 80, 500, 300), restored.Bounds)
             End Using
+
+            ' A shorter list saved over a longer one leaves none of the old items behind.
+            reg.AtRegistrySetArr("App", "List", "Item", {"a", "b", "c"}, 5)
+            reg.AtRegistrySetArr("App", "List", "Item", {"x"}, 5)
+            Assert.Equal({"x"}, reg.AtRegistryReadArr("App", "List", "Item", 5))
+            reg.AtRegistryDeleteValue("App", "NoKey", "Item000")
+            reg.AtRegistryDeleteApp("App")
+            Assert.Equal("A4", reg.AtRegistryRead("App", "Print", "用紙", "A4"))
         Finally
             Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\TablePrintTests", False)
         End Try

@@ -108,7 +108,7 @@ Public Class ClsTablePrintTests
         Dim fromText As New TablePrint.ClsTablePrint("", "")
 
         Assert.Equal(3, fromFile.SetDataFmCSVFile(file))
-        Assert.Equal(3, fromText.SetData(OrdersCsv))
+        Assert.Equal(3, fromText.SetData(OrdersCsv & vbCrLf))
 
         Dim rows = GetField(Of String())(fromFile, "_rows")
         Assert.Equal({"A01~!りんご~!3", "A02~!みかん~!12", "B10~!ぶどう~!7"}, rows)

@@ -50,6 +50,33 @@ Public Class CommonUtilitiesTests
     End Sub
 
     <Fact>
+    Public Sub SqlChecksKeepNoCommentMarkerAndFindEveryExecute()
+        Assert.Equal("5-1", _com.WebNum("5--1"))
+        Dim kind As Integer, isSelect, into, danger, several As Boolean, why As String = ""
+        Assert.Equal(0, _com.AtSQL_SQL文危険判定("SELECT * FROM T WHERE A = 1;", kind, isSelect, into, danger, several, why))
+        Assert.Equal(1, _com.AtSQL_SQL文危険判定("SELECT * FROM T EXEC sp_who", kind, isSelect, into, danger, several, why))
+        Assert.Equal(1, _com.AtSQL_SQL文危険判定("SELECT * FROM T EXECUTE('sp_who')", kind, isSelect, into, danger, several, why))
+        Assert.True(_com.AtSQL_入力項目危険チェック("1 exec sp_who", why))
+        Assert.Equal("DSN=atsmp", _com.AtSQL_ProviderCut(" LBL::Provider=MSDASQL;DSN=atsmp"))
+        Assert.Equal("DSN=atsmp;", _com.AtSQL_ProviderCut("DSN=atsmp;Provider=MSDASQL"))
+    End Sub
+
+    <Fact>
+    Public Sub StringAndArrayHelpersTakeEdgeInputWithoutFailing()
+        Assert.Equal("""", _com.atTrimDC(""""))
+        Assert.Equal("", _com.at項目ソート(" "))
+        Assert.Empty(_com.atArrDel({"a"}, "a"))
+        Dim os As String = ""
+        Assert.Equal(Environment.OSVersion.Version.Major, _com.atGetOSVersion(os))
+
+        Dim helpers = GetType(CommonUtilities).Assembly.GetType("TablePrint.TablePrintHelpers")
+        Assert.Equal("""", helpers.GetMethod("UnquoteString").Invoke(Nothing, {""""}))
+        Dim replace = Threading.Tasks.Task.Run(Function() helpers.GetMethod("ReplaceIgnoreCase").Invoke(Nothing, {"a-B-a", "a", "aa"}))
+        Assert.True(replace.Wait(10000))
+        Assert.Equal("aa-B-aa", replace.Result)
+    End Sub
+
+    <Fact>
     Public Sub DatesGiveTheFirstAndLastDayOfTheMonth()
         Assert.Equal(20240201, _com.at月初日月末日取得(20240215, 0))
         Assert.Equal(20240229, _com.at月初日月末日取得(20240215, 1))
