@@ -1124,7 +1124,8 @@ Partial Public Class CommonUtilities
 
     ''' <summary>
     ''' Unlike at前数字のみ取り出し, this keeps every digit, "-", "." and "," from the whole string and
-    ''' keeps commas, but never two "-" in a row. "1-2-3" stays "1-2-3", "5--1" gives "5-1", "¥1,200円" gives "1,200" and "abc" gives "".
+    ''' keeps commas, but never two "-" in a row. "1-2-3" stays "1-2-3", "5--1" gives "5-1",
+    ''' "¥1,200円" gives "1,200" and "abc" gives "".
     ''' </summary>
     Public Function atSQLInj_number(ByVal pSrc As String) As String
         '   機能 : 文字列内の数字のみ抽出
