@@ -535,10 +535,8 @@ Public Class ClsAtDGVCSVCom
                 CSV表示順(bkJ) = (bkJ)
             Next
         Else
-            Dim TmpArr() As String
-            TmpArr = CSV行データ   'CSV分解済みの列タイトル
             For bkJ = 0 To 項目数 - 1
-                ColHeaderList(bkJ) = TmpArr(bkJ)
+                ColHeaderList(bkJ) = CSV行データ(bkJ)   'CSV分解済みの列タイトル
                 CSV表示順(bkJ) = (bkJ)
             Next
         End If
