@@ -3,13 +3,7 @@ Option Explicit On
 
 Partial Public Class CommonUtilities
 
-    ''' <summary>
-    ''' This is the base added to two-digit years below 60 in CorrectTwoDigitYear.
-    ''' </summary>
     Public Const cProcessWeight As Integer = 2000
-    ''' <summary>
-    ''' Also serves as the bound above which a number counts as a full year when reading dates.
-    ''' </summary>
     Public Const cSQL文種別SP_その他命令 As Integer = 99
     Public Const c項目区切 As String = "~!"
     ''' <summary>
@@ -1113,7 +1107,7 @@ Partial Public Class CommonUtilities
                 ' A third field above 99 is taken as a four-digit year and read month first, so
                 ' "8/13/2006" gives 2006, 8, 13. Otherwise the year leads, so "06/08/13" gives
                 ' 2006, 8, 13.
-                If atCInt(pDate(2)) > cSQL文種別SP_その他命令 Then
+                If atCInt(pDate(2)) > 99 Then
 
                     pYY = atCInt(pDate(2))
                     pMM = atCInt(pDate(0))
@@ -1151,14 +1145,14 @@ Partial Public Class CommonUtilities
     Public Function CorrectTwoDigitYear(ByVal pYY As Integer) As Integer
 
         '0<= pYY <60 ⇒ pYY += 2000
-        If pYY > cSQL文種別SP_その他命令 Then
+        If pYY > 99 Then
             Return pYY
         End If
 
         If pYY >= 60 Then
             Return 1900 + pYY
         Else
-            Return cProcessWeight + pYY
+            Return 2000 + pYY
         End If
 
     End Function
