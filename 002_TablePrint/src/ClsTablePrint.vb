@@ -78,7 +78,7 @@ Public Class ClsTablePrint
     Private Const cBarCodeMsg As String = "バーコード印刷には、DotNetBarcode を使用しています。"
     Private Const cBarCodeNoMsg As String = "バーコード印刷未対応"
 
-    Private _barCodeMsg As String = "バーコード印刷には、DotNetBarcode を使用しています。"
+    Private _barCodeMsg As String = cBarCodeMsg
     Private _barCodeFg As Boolean = True
     Private _printDocument As System.Drawing.Printing.PrintDocument
     Private _previewDialog As System.Windows.Forms.PrintPreviewDialog
@@ -109,8 +109,8 @@ Public Class ClsTablePrint
     Dim _fontHeight As Integer = 10   '最大文字高さ＝最大Font高さ
     Dim _fontHalfHeight As Integer = 10    '最大文字高さの半分
     Dim _rowHeight As Integer = 32      '行高さ＝行ピッチ
-    Dim _rowGapTop As Integer = 3       '行前の隙間
-    Dim _rowGapBottom As Integer = 19      '行後の隙間
+    Dim _rowGapTop As Integer = cRowGapTopDefault       '行前の隙間
+    Dim _rowGapBottom As Integer = cRowGapBottomDefault      '行後の隙間
     Dim _headerBottom As Integer = cHeaderHeight      '列タイトル行の下端位置
     Dim _pagesV As Integer = 0   '縦印刷頁数
     Dim _pagesH As Integer = 0   '横印刷頁数
@@ -698,8 +698,8 @@ Public Class ClsTablePrint
         _dataFontSize = _AtReg.AtRegistryRead(strAppName, cRegPrint, "FontSizeData", 10)
         _decimalPlaces = _AtReg.AtRegistryRead(strAppName, cRegPrint, "少数桁数", 0)
         _rowHeight = _AtReg.AtRegistryRead(strAppName, cRegPrint, "行高さ", 14)
-        _rowGapTop = _AtReg.AtRegistryRead(strAppName, cRegPrint, "上行隙間", 3)
-        _rowGapBottom = _AtReg.AtRegistryRead(strAppName, cRegPrint, "下行隙間", 19)
+        _rowGapTop = _AtReg.AtRegistryRead(strAppName, cRegPrint, "上行隙間", cRowGapTopDefault)
+        _rowGapBottom = _AtReg.AtRegistryRead(strAppName, cRegPrint, "下行隙間", cRowGapBottomDefault)
         _marginLeft = _AtReg.AtRegistryRead(strAppName, cRegPrint, "Margin紙Area左横", 32)
         _marginRight = _AtReg.AtRegistryRead(strAppName, cRegPrint, "Margin紙Area右横", 28)
         _marginTop = _AtReg.AtRegistryRead(strAppName, cRegPrint, "Margin紙Area上縦", 32)
@@ -707,26 +707,25 @@ Public Class ClsTablePrint
 
     End Sub
     ''' <summary>
-    ''' The key names and the "Print" section must match LoadPrintConfig exactly, or saved values
-    ''' are read back as defaults.
+    ''' The key names must match LoadPrintConfig exactly, or saved values are read back as defaults.
     ''' </summary>
     Private Sub PrintConfigKeep印刷設定保存()
         Dim strAppName As String = My.Application.Info.AssemblyName
         Dim intRtn As Integer = 0
 
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "用紙サイズ", _paperIndex)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "用紙方向横", _landscape)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "最大列文字数", _maxColChars)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "FontSizeData", _dataFontSize)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "少数桁数", _decimalPlaces)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "行高さ", _rowHeight)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "上行隙間", _rowGapTop)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "下行隙間", _rowGapBottom)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "用紙サイズ", _paperIndex)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "用紙方向横", _landscape)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "最大列文字数", _maxColChars)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "FontSizeData", _dataFontSize)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "少数桁数", _decimalPlaces)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "行高さ", _rowHeight)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "上行隙間", _rowGapTop)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "下行隙間", _rowGapBottom)
 
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "Margin紙Area左横", _marginLeft)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "Margin紙Area右横", _marginRight)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "Margin紙Area上縦", _marginTop)
-        intRtn = _AtReg.AtRegistrySet(strAppName, "Print", "Margin紙Area下縦", _marginBottom)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "Margin紙Area左横", _marginLeft)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "Margin紙Area右横", _marginRight)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "Margin紙Area上縦", _marginTop)
+        intRtn = _AtReg.AtRegistrySet(strAppName, cRegPrint, "Margin紙Area下縦", _marginBottom)
 
     End Sub
 
@@ -744,7 +743,7 @@ Public Class ClsTablePrint
         p列情報.列タイトル = ""
         p列情報.列最大文字数 = 0
         p列情報.列印刷文字数 = 0
-        p列情報.ColAlign = 0
+        p列情報.ColAlign = cColAlign_Left
         p列情報.PgNo = 0
         p列情報.印刷開始位置 = 0
         p列情報.印刷終了位置 = 0
@@ -1085,7 +1084,7 @@ Public Class ClsTablePrint
         _sumRowAdded = False
         strS = ""
         For lngC = 0 To _cols.Length - 1
-            If lngC > 0 Then strS += "~!"
+            If lngC > 0 Then strS += CommonUtilities.c項目区切
             If pRowList.Length > lngC Then
                 strD = pRowList(lngC).Trim
                 strD = _AtCom.atReplaceLS(strD, vbCrLf, " ")
@@ -1156,7 +1155,7 @@ Public Class ClsTablePrint
         strDD = ""
         If _sumRow = False Then Exit Sub
         For lngC = 0 To _cols.Length - 1
-            If lngC > 0 Then strDD += "~!"
+            If lngC > 0 Then strDD += CommonUtilities.c項目区切
             If _cols(lngC).SumFG = 1 Then
                 Select Case _cols(lngC).DataType
                     Case cTypeI
@@ -1203,13 +1202,13 @@ Public Class ClsTablePrint
         p文字列 = p文字列.Trim
         ' Types 0 to 2 are passed through. Any other value, -1 by default, uses 1 when the text
         ' starts with a double quote and 0 otherwise, and then each field goes through atTrimDC.
-        If pCSVType = 0 Or pCSVType = 1 Or pCSVType = 2 Then
+        If pCSVType = cCSVTypeカンマ Or pCSVType = cCSVTypeダブル Or pCSVType = cCSVTypeシングル Then
             lngR = _AtCom.atCSV分解(p文字列, Strs, pCSVType, 0, ",")
         Else
             If p文字列 <> "" AndAlso p文字列.Substring(0, 1) = """" Then
-                lngR = _AtCom.atCSV分解(p文字列, Strs, 1, 0, ",")
+                lngR = _AtCom.atCSV分解(p文字列, Strs, cCSVTypeダブル, 0, ",")
             Else
-                lngR = _AtCom.atCSV分解(p文字列, Strs, 0, 0, ",")
+                lngR = _AtCom.atCSV分解(p文字列, Strs, cCSVTypeカンマ, 0, ",")
             End If
             For lngI As Integer = 0 To Strs.Length - 1
                 Strs(lngI) = _AtCom.atTrimDC(Strs(lngI))
@@ -1226,8 +1225,8 @@ Public Class ClsTablePrint
         ' counts read.
         _DataSet集計行()
         _GetPaperSizeAreaPrintAria(e)
-        _pagesH = _Decision横着条件(_areaLeft, _areaWidth, _fontHalfHeight) + 1
-        _rowsPerPage = _Decision縦ベジタブル数量確定(_areaTop, _areaHeight, _headerBottom, _fontHeight, _rowGapTop, _rowGapBottom)
+        _pagesH = _Decision横頁列割付(_areaLeft, _areaWidth, _fontHalfHeight) + 1
+        _rowsPerPage = _Decision縦頁行数確定(_areaTop, _areaHeight, _headerBottom, _fontHeight, _rowGapTop, _rowGapBottom)
         ' Rows per page divided by rows, rounded up, with the total row counted. Example: 95 rows
         ' at 40 per page gives 2 remainder 15, so 3 vertical pages. _rowsPerPage must be at least
         ' 1 here, or the Mod raises DivideByZeroException.
@@ -1302,7 +1301,7 @@ Public Class ClsTablePrint
 
     End Sub
 
-    Private Function _Decision横着条件(ByVal pleft As Integer, ByVal pRight As Integer, ByVal pHighCC As Integer) As Integer
+    Private Function _Decision横頁列割付(ByVal pleft As Integer, ByVal pWidth As Integer, ByVal pHighCC As Integer) As Integer
         Dim lngPage As Integer
         Dim lngX As Integer = 0
         lngPage = 0
@@ -1363,9 +1362,9 @@ Public Class ClsTablePrint
             ' Column width is half height times chars, plus 6, plus 1.5% of font height times
             ' chars. Example: half height 8, font 16, 10 chars gives 80 + 6 + CInt(2.4) = 88.
             lngW = pHighCC * _cols(lngC).列印刷文字数 + 6 + _GetColExtraWidth(_fontHeight, _cols(lngC).列印刷文字数)
-            ' pRight receives _areaWidth, so the right limit is _areaLeft + _areaWidth. A column
-            ' that would cross it moves to the next horizontal page.
-            If lngX + lngW > pleft + pRight Then
+            ' The right limit is _areaLeft + _areaWidth. A column that would cross it moves to the
+            ' next horizontal page.
+            If lngX + lngW > pleft + pWidth Then
                 '次の横頁へ
                 lngPage += 1
                 lngColInPage = 0
@@ -1388,19 +1387,17 @@ Public Class ClsTablePrint
         Return CInt(sngW)
     End Function
 
-    Private Function _Decision縦ベジタブル数量確定(ByVal pTop As Integer, ByVal pBottom As Integer, ByVal ROWHigh印刷幅 As Integer, ByVal pHigh文字基本幅 As Integer, ByVal pROW間隙 As Integer, ByVal pROW2行印刷時必要空き As Integer) As Integer
+    Private Function _Decision縦頁行数確定(ByVal pTop As Integer, ByVal pHeight As Integer, ByVal ROWHigh印刷幅 As Integer, ByVal pHigh文字基本幅 As Integer, ByVal pROW間隙 As Integer, ByVal pROW2行印刷時必要空き As Integer) As Integer
         Dim lngdrow As Integer
         ' This is the same pitch as the rows drawn in _印刷_明細. After _GetPaperSizeAreaPrintAria,
         ' font height plus both gaps always equals _rowHeight.
         Dim lngRowHeight As Integer = pHigh文字基本幅 + pROW間隙 + pROW2行印刷時必要空き
         lngdrow = 0
-        lngdrow = 0
-        ' pBottom receives _areaHeight, so the limit is _areaTop + _areaHeight. The loop stops at
-        ' the first count n whose rows reach the limit and returns n - 1, the largest count that
-        ' ends before it. Example: header bottom 109, pitch 32, limit 728 gives n = 20 (749), so
-        ' 19 rows. The result is 0 when not even one row fits, and -1 when the header alone
-        ' reaches the limit.
-        Do While pTop + pBottom > ROWHigh印刷幅 + lngRowHeight * lngdrow
+        ' The limit is _areaTop + _areaHeight. The loop stops at the first count n whose rows
+        ' reach the limit and returns n - 1, the largest count that ends before it. Example:
+        ' header bottom 109, pitch 32, limit 728 gives n = 20 (749), so 19 rows. The result is 0
+        ' when not even one row fits, and -1 when the header alone reaches the limit.
+        Do While pTop + pHeight > ROWHigh印刷幅 + lngRowHeight * lngdrow
             lngdrow += 1
         Loop
         Return lngdrow - 1
@@ -1547,9 +1544,9 @@ Public Class ClsTablePrint
             End If
             e.Graphics.DrawString(strRowNo, _dataFont, Brushes.Black, _rowNoLeft, intRowTop + _rowGapTop)
             e.Graphics.DrawLine(_penThick, _rowNoLeft, intRowTop, _rowNoLeft, intRowBottom)
-            ' This splits on the same "~!" that _DataSet joined with, so each index matches its
+            ' This splits on the same separator that _DataSet joined with, so each index matches its
             ' column.
-            strCols = _AtCom.at項目分解(_rows(intRow), "~!")
+            strCols = _AtCom.at項目分解(_rows(intRow), CommonUtilities.c項目区切)
             For intCol = intStartCol To intEndCol
                 Select Case _cols(intCol).DataType
                     Case cTypeB8, cTypeJ8, cTypeB13, cTypeJ13, cTypeB39, cTypeC39, cTypeQR
@@ -1580,7 +1577,7 @@ Public Class ClsTablePrint
                             barcode.WriteBar(strCols(intCol), CSng(_cols(intCol).印刷開始位置 + 6), CSng(intRowTop + _rowGapTop), CSng(_cols(intCol).印刷終了位置 - _cols(intCol).印刷開始位置 - 12), CSng(_rowHeight - 8), e.Graphics)
                         End If
                     Case Else
-                        e.Graphics.DrawString(CStr(_1行内一列内容出力(strCols(intCol), _cols(intCol).列印刷文字数, _cols(intCol).ColAlign)), _dataFont, Brushes.Black, _cols(intCol).印刷開始位置, intRowTop + _rowGapTop)
+                        e.Graphics.DrawString(_1行内一列内容出力(strCols(intCol), _cols(intCol).列印刷文字数, _cols(intCol).ColAlign), _dataFont, Brushes.Black, _cols(intCol).印刷開始位置, intRowTop + _rowGapTop)
                 End Select
                 '列の枠線
                 If _sumRow And intEndRow = _rows.Length - 1 And intRow = intEndRow Then
@@ -1634,7 +1631,7 @@ Public Class ClsTablePrint
         Return True
 
     End Function
-    Private Function _1行内一列内容出力(ByVal pOut As String, ByVal pColDataLen As Integer, ByVal pAlign As Integer) As Object
+    Private Function _1行内一列内容出力(ByVal pOut As String, ByVal pColDataLen As Integer, ByVal pAlign As Integer) As String
         Dim strL As String = ""
         Dim strRtn As String = ""
         Dim intOutLen As Integer = 0
@@ -1827,7 +1824,7 @@ Public Class ClsTablePrint
             lngA = DataGridViewContentAlignment.TopRight Then
                 strs(lngC) = cColAlign_Right
             Else
-                strs(lngC) = 0
+                strs(lngC) = cColAlign_Left
             End If
         Next
         Return strs
