@@ -29,7 +29,7 @@ Public Class Frm列フォーマット作成
     End Sub
     Private Sub クリア()
         TxtAns.Text = ""
-        For i As Integer = 0 To 14
+        For i As Integer = 0 To c行Max - 1
             pvCmb列番号(i).Text = ""
             pvCmbDataType(i).Text = ""
             pvChk合計(i).Checked = False
@@ -40,7 +40,7 @@ Public Class Frm列フォーマット作成
     Private Function All列フォーマット作成() As String
         Dim s As String = ""
 
-        For n As Integer = 0 To 14
+        For n As Integer = 0 To c行Max - 1
             s = s & 列フォーマット作成(n)
         Next
         ' Trim drops the space after the last ", " so the trailing comma can be cut, e.g. "1/S,
