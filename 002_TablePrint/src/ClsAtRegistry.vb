@@ -167,7 +167,6 @@ Public Class ClsAtRegistry
     End Function
     Public Function AtRegistrySetCmb(ByVal pAppName As String, ByVal pModName As String, ByVal pSubName As String, ByVal pSetValueNameBase As String, ByRef pCmb As ComboBox, pArrMax As Integer) As Integer
 
-        Dim ret As Integer
         Dim strarr() As String = objAtCom.atCmb_配列(pCmb)
         Return Me.AtRegistrySetArr(pAppName & "\" & pModName, pSubName, pSetValueNameBase, strarr, pArrMax)
 
@@ -175,9 +174,7 @@ Public Class ClsAtRegistry
 
     Public Function AtRegistrySetCmb(ByVal pAppName As String, ByVal pModName As String, ByVal pSetValueNameBase As String, ByRef pCmb As ComboBox, pArrMax As Integer) As Integer
 
-        Dim ret As Integer
         Dim strarr() As String = objAtCom.atCmb_配列(pCmb)
-        Dim 中キー As String
         Return Me.AtRegistrySetArr(pAppName, pModName, pSetValueNameBase, strarr, pArrMax)
 
     End Function
@@ -279,7 +276,6 @@ Public Class ClsAtRegistry
         ' Starts as a zero-length array, so a key with no entries returns an empty array, not
         ' Nothing.
         Dim rtnArr(-1) As String
-        Dim lngKazuMax As Integer
         Dim lngKazu As Integer = 0
         Dim KazuMax As Integer
 
@@ -570,8 +566,6 @@ Public Class ClsAtRegistry
 
         Dim AxTop As Integer
         Dim AxLeft As Integer
-        Dim AxWidth As Integer
-        Dim AxHeight As Integer
         Dim GetCol As String = ""
         Dim wLong As Integer = System.Windows.Forms.SystemInformation.WorkingArea.Width
         Dim wHight As Integer = System.Windows.Forms.SystemInformation.WorkingArea.Height
