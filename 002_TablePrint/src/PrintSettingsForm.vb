@@ -111,7 +111,7 @@ Class PrintSettingsForm
         _result = 1
         Me.Close()
     End Sub
-    Private Sub CancelButton_Click(sender As System.Object, e As System.EventArgs) Handles CancelButton.Click
+    Private Sub CancelButton_Click(sender As System.Object, e As System.EventArgs) Handles CancelSettingsButton.Click
         _result = 0
         Me.Close()
     End Sub
