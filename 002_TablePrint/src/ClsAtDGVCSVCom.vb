@@ -17,8 +17,7 @@ Public Class ClsAtDGVCSVCom
     Protected _AtCom As New CommonUtilities
 
     ''' <summary>
-    ''' These are the values DGCSV_文字配列中のデータ型を推定 returns. DGCSV_文字配列データ型推定 compares them against the
-    ''' literals 1, 2, 3 and 9, so the numbers must not change.
+    ''' These are the values DGCSV_文字配列中のデータ型を推定 returns.
     ''' </summary>
     Const 型_整数 As Integer = 1
     Const 型_金額 As Integer = 2
@@ -27,7 +26,7 @@ Public Class ClsAtDGVCSVCom
 
 
     ''' <summary>
-    ''' One parsed check-mask entry, filled by AtCodeMaskck_syouron. 列番号 is -1 when the entry could
+    ''' One parsed check-mask entry, filled by AtCodeMaskck_解析. 列番号 is -1 when the entry could
     ''' not be parsed.
     ''' </summary>
     Private Structure AtCodeMaskCktype
@@ -1362,27 +1361,28 @@ ERR_RTN:
             Else
                 FLG_D = False
                 FLG_M = False
-                ' Precedence across values: 9 (text) is final once seen. 2 and 3 replace each
-                ' other, so the last of them wins. 1 holds only while nothing else has been seen.
+                ' Precedence across values: 型_文字列 is final once seen. 型_金額 and 型_コード replace
+                ' each other, so the last of them wins. 型_整数 holds only while nothing else has
+                ' been seen.
                 Select Case DGCSV_文字配列中のデータ型を推定(TestStr)
-                    Case 9          '文字列だぞ
-                        フィールドの型推定完了 = 9
+                    Case 型_文字列          '文字列だぞ
+                        フィールドの型推定完了 = 型_文字列
                         ' Lands on the date and length checks below, so text values still take
                         ' part in the length comparison.
                         GoTo RT_D1
-                    Case 2          'C NULL 禁止
-                        If フィールドの型推定完了 = 9 Then GoTo RT_D1       '文字列だぞ
-                        フィールドの型推定完了 = 2
+                    Case 型_金額          'C NULL 禁止
+                        If フィールドの型推定完了 = 型_文字列 Then GoTo RT_D1       '文字列だぞ
+                        フィールドの型推定完了 = 型_金額
                         GoTo RT_D1
-                    Case 3          'DATE H NULL 禁止
-                        If フィールドの型推定完了 = 9 Then GoTo RT_D1      '文字列だぞ
-                        フィールドの型推定完了 = 3
+                    Case 型_コード          'DATE H NULL 禁止
+                        If フィールドの型推定完了 = 型_文字列 Then GoTo RT_D1      '文字列だぞ
+                        フィールドの型推定完了 = 型_コード
                         GoTo RT_D1
-                    Case 1
-                        If フィールドの型推定完了 <> 9 _
-                                    And フィールドの型推定完了 <> 2 _
-                                    And フィールドの型推定完了 <> 3 Then
-                            フィールドの型推定完了 = 1
+                    Case 型_整数
+                        If フィールドの型推定完了 <> 型_文字列 _
+                                    And フィールドの型推定完了 <> 型_金額 _
+                                    And フィールドの型推定完了 <> 型_コード Then
+                            フィールドの型推定完了 = 型_整数
                         End If
                 End Select
             End If
@@ -1438,16 +1438,16 @@ RT_D1:
                 ' date range give "D", e.g. 20150114 and 20141231. A single non-zero value always
                 ' counts as uniform, so a one-row numeric column gives "H" unless it is such a
                 ' date.
-                If フィールドの型推定完了 = 1 Then
+                If フィールドの型推定完了 = 型_整数 Then
                     If FLG_日付 Then
                         Return "D"
                     Else
                         Return "H"
                     End If
-                ElseIf フィールドの型推定完了 = 3 Then
+                ElseIf フィールドの型推定完了 = 型_コード Then
                     Return "H"
                 Else
-                    If フィールドの型推定完了 = 2 Then
+                    If フィールドの型推定完了 = 型_金額 Then
                         Return "C"
                     Else
                         '　文字列
@@ -1457,10 +1457,10 @@ RT_D1:
             Else
                 ' Same-length values of any other length: integers and codes both become "H". So
                 ' "L" needs lengths that differ.
-                If フィールドの型推定完了 = 1 Or フィールドの型推定完了 = 3 Then
+                If フィールドの型推定完了 = 型_整数 Or フィールドの型推定完了 = 型_コード Then
                     Return "H"
                 Else
-                    If フィールドの型推定完了 = 2 Then
+                    If フィールドの型推定完了 = 型_金額 Then
                         Return "C"
                     Else
                         '　文字列
@@ -1468,12 +1468,12 @@ RT_D1:
                     End If
                 End If
             End If
-        ElseIf フィールドの型推定完了 = 1 Then
+        ElseIf フィールドの型推定完了 = 型_整数 Then
             ' "L" only when lengths differ and every non-zero value is plain digits.
             Return "L"
         Else
             ' Differing lengths with any amount value give "C". Text or code values give "S".
-            If フィールドの型推定完了 = 2 Then Return "C"
+            If フィールドの型推定完了 = 型_金額 Then Return "C"
             '　文字列
             Return "S"
         End If
@@ -1595,7 +1595,7 @@ RT_D1:
         If pOrgMask = "" Then Return 1
         ' Mask entries are separated by "~!", each as column~flag~length~regex, e.g.
         ' "0~H~5~^[0-9A-Z]+$~!3~Z~0~.*". Columns are 0-based.
-        bkMaskZ = AtCodeMaskck_syouron(pOrgMask, AtCodeMaskCk)
+        bkMaskZ = AtCodeMaskck_解析(pOrgMask, AtCodeMaskCk)
         If bkMaskZ < 1 Then Return 1                    'チェック対象がない場合
 
 
@@ -1647,9 +1647,9 @@ RT_D1:
         End Try
     End Function
 
-    Private Function AtCodeMaskck_syouron(ByVal pOrgMask1 As String, ByRef pAtCodeMaskCk() As AtCodeMaskCktype) As Integer
+    Private Function AtCodeMaskck_解析(ByVal pOrgMask1 As String, ByRef pAtCodeMaskCk() As AtCodeMaskCktype) As Integer
         Dim bkI As Integer
-        Dim bkStr() As String = Split(pOrgMask1, "~!")
+        Dim bkStr() As String = Split(pOrgMask1, CommonUtilities.c項目区切)
         Dim Tmp() As String
         For bkI = 0 To bkStr.Length - 1
             ReDim Preserve pAtCodeMaskCk(bkI)
@@ -1691,7 +1691,7 @@ RT_D1:
     Public Function DGCSV_汎用一覧選択構文解析(ByRef pDGCSV_汎用一覧選択() As DGCSV_汎用一覧選択type, ByVal p書式指定文字列 As String) As Integer
 
         Dim bkI As Integer
-        Dim SYOU() As String = Split(p書式指定文字列, "~!")
+        Dim SYOU() As String = Split(p書式指定文字列, CommonUtilities.c項目区切)
         Dim Tmp() As String
         Dim CR As Integer = 0
         Tmp = Nothing
