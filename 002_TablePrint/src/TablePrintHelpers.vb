@@ -23,7 +23,7 @@ Module TablePrintHelpers
     Public Const ModeThird As Integer = 3
 
     ''' <summary>
-    ''' SplitRecords repeats this literal as its default separator.
+    ''' SplitRecords's default separator.
     ''' </summary>
     Public Const TildeSeparator As String = "~!"
     Public Const CaretPipeSeparator As String = "^|"
@@ -55,9 +55,8 @@ Module TablePrintHelpers
         ' a multiple of 10: 15 gives two steps. Zero or negative waits return at once. Time spent
         ' in DoEvents is not counted, so the real wait is longer.
         Dim interval As Integer = 10
-        Dim total As Integer = milliseconds
         Dim elapsed As Integer = 0
-        Do While elapsed < total
+        Do While elapsed < milliseconds
             System.Threading.Thread.Sleep(interval)
             elapsed = elapsed + interval
             Application.DoEvents()
@@ -67,32 +66,32 @@ Module TablePrintHelpers
     '-------------------------------------------------------------------- 
     ' 文字列置換（大文字小文字を区別しない）
     '-------------------------------------------------------------------- 
-    Public Function ReplaceIgnoreCase(ByVal Data As String, ByVal atMark As String,
-           ByVal Chr As String) As String
-        Dim btmMae As String
-        Dim btmAfter As String
+    Public Function ReplaceIgnoreCase(ByVal Data As String, ByVal search As String,
+           ByVal replacement As String) As String
+        Dim before As String
+        Dim after As String
         Dim ptNow As Integer = -1
-        btmMae = ""
-        btmAfter = ""
+        before = ""
+        after = ""
         'もし、２つの文字列が同じなら、 
-        If atMark.ToUpper = Chr.ToUpper Then
+        If search.ToUpper = replacement.ToUpper Then
             Return Data
         End If
-        ptNow = Data.IndexOf(atMark, System.StringComparison.OrdinalIgnoreCase)
+        ptNow = Data.IndexOf(search, System.StringComparison.OrdinalIgnoreCase)
         '第一ポインタ 初期処理 
         ' 文字列の位置検索ループ 
         Do While ptNow >= 0
             '見つかった位置で、文字列を折る 
-            btmMae = Microsoft.VisualBasic.Left(Data, ptNow)
+            before = Microsoft.VisualBasic.Left(Data, ptNow)
             ' Mid$ is 1-based while IndexOf is 0-based, hence the + 1. Example: "aXYb" with "xy"
             ' gives ptNow 1, Left "a", and Mid from 4 for 1 character, "b".
-            btmAfter = Microsoft.VisualBasic.Mid$(Data, ptNow + atMark.Length + 1,
-                            Data.Length - (ptNow + atMark.Length))
-            Data = btmMae + Chr + btmAfter
+            after = Microsoft.VisualBasic.Mid$(Data, ptNow + search.Length + 1,
+                            Data.Length - (ptNow + search.Length))
+            Data = before + replacement + after
             ' 連結 
-            ' The search goes on after the inserted text, so a replacement that contains atMark
+            ' The search goes on after the inserted text, so a replacement that contains search
             ' is not replaced again.
-            ptNow = Data.IndexOf(atMark, ptNow + Chr.Length, System.StringComparison.OrdinalIgnoreCase)
+            ptNow = Data.IndexOf(search, ptNow + replacement.Length, System.StringComparison.OrdinalIgnoreCase)
         Loop
         ' ループの最後 
         Return Data
@@ -101,22 +100,21 @@ Module TablePrintHelpers
     '--------------------------------------------------------------------- 
     ' パイプ文字列から先頭の分割文字::までを取り除く関数
     Public Function ExtractAfterSeparator(ByVal s As String) As String
-        Dim i As String
+        Dim result As String
         Dim Len1 As Integer
-        Dim dotPosition As Integer
+        Dim separatorPosition As Integer
         s = Trim(s)
         Len1 = Len(s)
-        dotPosition = InStr(s, ColonSeparator)
-        If dotPosition > 0 Then
-            ' The offset 2 is the length of ColonSeparator. Example: "abc::def" gives dotPosition
-            ' 4 and Mid from 6 for 3 characters, "def". Only the first "::" is removed; without
-            ' one, the trimmed input is returned.
-            i = Mid$(s, dotPosition + 2, Len1 - dotPosition - 1)
+        separatorPosition = InStr(s, ColonSeparator)
+        If separatorPosition > 0 Then
+            ' The offset 2 is the length of ColonSeparator. Example: "abc::def" gives
+            ' separatorPosition 4 and Mid from 6 for 3 characters, "def". Only the first "::" is
+            ' removed; without one, the trimmed input is returned.
+            result = Mid$(s, separatorPosition + 2, Len1 - separatorPosition - 1)
         Else
-            i = s
+            result = s
         End If
-        ExtractAfterSeparator = i
-        Exit Function
+        ExtractAfterSeparator = result
     End Function
     ' ExtractAfterSeparator
     '--------------------------------------------------------------------- 
@@ -280,7 +278,7 @@ Module TablePrintHelpers
         End If
         ' Largest value that fits in keta digits, e.g. 99 for 2. keta is capped at 9 above because
         ' 10 ^ 10 - 1 does not fit an Integer.
-        Dim kirisute As Integer = CInt((10 ^ keta) - 1)
+        Dim largest As Integer = CInt((10 ^ keta) - 1)
         Dim padded As String = ""
         ' Fifteen pad characters always outnumber keta, so RightChars always gets at least keta
         ' characters. Example: 7 with keta 3 gives "007", and 123 with keta 2 gives "99". Only the
@@ -289,8 +287,8 @@ Module TablePrintHelpers
         If num < 0 Then
             num = 0
         End If
-        If num > kirisute Then
-            num = kirisute
+        If num > largest Then
+            num = largest
         End If
         Return RightChars(padded & num.ToString, keta)
     End Function
@@ -322,7 +320,7 @@ Module TablePrintHelpers
     ''' <returns>文字列配列</returns>
     ''' <remarks></remarks>
     Public Function SplitRecords(sTarget As String, _
-                                 Optional sSeparator As String = "~!") As String()
+                                 Optional sSeparator As String = TildeSeparator) As String()
         ' Split returns one empty item for an empty string, not an empty array.
         Return Split(sTarget, sSeparator)
     End Function
@@ -1040,7 +1038,7 @@ continue1:
     ''' <param name="keepCount">残す世代数</param>
     ''' <remarks></remarks>
     Public Sub RotateLogFiles(ByVal fileName As String, ByVal keepCount As Integer)
-        Dim ok As Boolean = RotateFiles(fileName, keepCount, False)
+        RotateFiles(fileName, keepCount, False)
     End Sub
 
     ''' <summary>
