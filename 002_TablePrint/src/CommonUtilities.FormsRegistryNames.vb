@@ -16,7 +16,7 @@ Partial Public Class CommonUtilities
     Private Function ReadRegistryValue(appName As String, valueName As String, defaultValue As Object) As Object
         ' All settings live under HKEY_CURRENT_USER\Software\At\<appName>; the overloads above add
         ' trimmed segments joined by backslashes.
-        Dim keyPath = "Software\" + "At" + "\" + appName.Trim
+        Dim keyPath = "Software\At\" + appName.Trim
         Return ReadRegistryOrDefault(keyPath, valueName, defaultValue)
     End Function
     Private Function ReadRegistryOrDefault(keyPath As String, valueName As String, defaultValue As Object) As Object

@@ -104,7 +104,6 @@ Partial Public Class CommonUtilities
         If pSrc Is Nothing Then Return ""
 
         pWStr2 = ""
-        pWStr2 = ""
         ' Backslash and double quote are doubled one character at a time, and only then does CRLF
         ' become \n, so the backslash of \n stays single. Example: C:\x, CRLF, "q" becomes
         ' C:\\x\n""q"". A lone CR or LF is left as it is.
@@ -132,7 +131,6 @@ Partial Public Class CommonUtilities
 
         pWStr2 = ""
         If pSrc = Nothing Then pSrc = ""
-        pWStr2 = ""
         ' This loop reads one character ahead. \n gives CRLF, \\ gives one backslash and a doubled
         ' quote gives one quote. Any other character is copied, including a lone backslash or
         ' quote. Raising i inside the For loop skips the second character of the pair.
@@ -174,7 +172,7 @@ Partial Public Class CommonUtilities
     End Function
 #End Region
 #Region "複数定義文字配列操作　文字列内の項目区切り分離処理用変換(デフォルト)"
-    Public Function at項目ソート(ByVal pSrc As String, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目ソート(ByVal pSrc As String, Optional ByVal p区切文字列 As String = c項目区切) As String
         Dim pWStr1 As String
         Dim pWStr2() As String
 
@@ -201,7 +199,7 @@ Partial Public Class CommonUtilities
         pWArr = at項目分解(pSrc, ",")
         Return pWArr
     End Function
-    Public Function at項目結合(ByRef pArr() As String, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目結合(ByRef pArr() As String, Optional ByVal p区切文字列 As String = c項目区切) As String
         Dim i As Integer
 
         ' Nothing or an empty array gives "". Every item is trimmed and the delimiter goes only
@@ -214,7 +212,7 @@ Partial Public Class CommonUtilities
             at項目結合 = at項目結合 & pArr(i).Trim
         Next
     End Function
-    Public Function at項目分解(ByVal pSrc As String, Optional ByVal p区切文字列 As String = "~!") As String()
+    Public Function at項目分解(ByVal pSrc As String, Optional ByVal p区切文字列 As String = c項目区切) As String()
         Dim pArr() As String
 
         ' Whitespace-only input returns Nothing, not an empty array, so callers must test for
@@ -224,7 +222,7 @@ Partial Public Class CommonUtilities
         pArr = Split(pSrc, p区切文字列)
         Return pArr
     End Function
-    Public Function at項目数返(ByVal pSrc As String, Optional ByVal p区切文字列 As String = "~!") As Integer
+    Public Function at項目数返(ByVal pSrc As String, Optional ByVal p区切文字列 As String = c項目区切) As Integer
         Dim pArr() As String
 
         ' Split of an empty string gives one empty element, so "" counts as 1 item, while at項目分解
@@ -232,7 +230,7 @@ Partial Public Class CommonUtilities
         pArr = Split(pSrc, p区切文字列)
         Return pArr.Length
     End Function
-    Public Function at項目位置(ByVal pSrc As String, ByVal p検査項目 As String, Optional ByVal p区切文字列 As String = "~!") As Integer
+    Public Function at項目位置(ByVal pSrc As String, ByVal p検査項目 As String, Optional ByVal p区切文字列 As String = c項目区切) As Integer
         Dim pWIndex As Integer
 
         pWIndex = -1
@@ -248,10 +246,10 @@ Partial Public Class CommonUtilities
         Next
         Return pWIndex
     End Function
-    Public Function at項目追加(ByVal pSrc As String, ByVal p追加項目 As String, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目追加(ByVal pSrc As String, ByVal p追加項目 As String, Optional ByVal p区切文字列 As String = c項目区切) As String
         Return at項目追加(pSrc, p追加項目, c項目Max, p区切文字列)
     End Function
-    Public Function at項目追加(ByVal pSrc As String, ByVal p追加項目 As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目追加(ByVal pSrc As String, ByVal p追加項目 As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = c項目区切) As String
         Dim pWI As Integer
         Dim pWStr1 As String
 
@@ -281,10 +279,10 @@ Partial Public Class CommonUtilities
         Return pWStr1
 
     End Function
-    Public Function at項目削除(ByVal pSrc As String, ByVal p削除項目 As String, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目削除(ByVal pSrc As String, ByVal p削除項目 As String, Optional ByVal p区切文字列 As String = c項目区切) As String
         Return at項目削除(pSrc, p削除項目, c項目Max, p区切文字列)
     End Function
-    Public Function at項目削除(ByVal pSrc As String, ByVal p削除項目 As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目削除(ByVal pSrc As String, ByVal p削除項目 As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = c項目区切) As String
         Dim pWI As Integer
         Dim pWStr1 As String
 
@@ -313,10 +311,10 @@ Partial Public Class CommonUtilities
         End If
         Return pWStr1
     End Function
-    Public Function at項目数調整(ByVal pSrc As String, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目数調整(ByVal pSrc As String, Optional ByVal p区切文字列 As String = c項目区切) As String
         Return at項目数調整(pSrc, c項目Max, p区切文字列)
     End Function
-    Public Function at項目数調整(ByVal pSrc As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = "~!") As String
+    Public Function at項目数調整(ByVal pSrc As String, ByVal p調整項目数 As Integer, Optional ByVal p区切文字列 As String = c項目区切) As String
         Dim pWI As Integer
         Dim pWStr1 As String
 
@@ -510,7 +508,6 @@ Partial Public Class CommonUtilities
         Dim pWI As Integer
 
         tmpArray = {}
-        pWI = 0
         pWI = 0
         ReDim tmpArray(-1)
         ' An index outside the array removes nothing. The remaining entries are trimmed and
@@ -795,28 +792,28 @@ Partial Public Class CommonUtilities
         Return pWStr1
     End Function
 #Region "レジストリー　関数"
-    Private Function SaveRegistrySetting(ByVal p1 As String, ByVal p2 As String, ByVal p3 As String, ByVal p4 As String, ByVal pValue As Object) As Integer
+    Private Function SaveRegistrySetting(ByVal appName As String, ByVal section As String, ByVal subSection As String, ByVal valueName As String, ByVal pValue As Object) As Integer
         ' Path parts are trimmed and joined with backslashes, but the value name is not trimmed.
         ' Example: ("App","Print","Size","Width",v) writes value Width under
         ' HKCU\Software\At\App\Print\Size.
-        Return SaveRegistrySetting(p1.Trim & "\" & p2.Trim & "\" & p3.Trim, p4, pValue)
+        Return SaveRegistrySetting(appName.Trim & "\" & section.Trim & "\" & subSection.Trim, valueName, pValue)
     End Function
-    Private Function SaveRegistrySetting(ByVal p1 As String, ByVal p2 As String, ByVal p3 As String, ByVal pValue As Object) As Integer
-        Return SaveRegistrySetting(p1.Trim & "\" & p2.Trim, p3, pValue)
+    Private Function SaveRegistrySetting(ByVal appName As String, ByVal section As String, ByVal valueName As String, ByVal pValue As Object) As Integer
+        Return SaveRegistrySetting(appName.Trim & "\" & section.Trim, valueName, pValue)
     End Function
-    Private Function SaveRegistrySetting(ByVal p1 As String, ByVal p2 As String, ByVal pValue As Object) As Integer
+    Private Function SaveRegistrySetting(ByVal appName As String, ByVal valueName As String, ByVal pValue As Object) As Integer
         Dim pWStr1 As String
         ' Every setting goes under HKEY_CURRENT_USER\Software\At.
-        pWStr1 = "Software\At\" & p1.Trim
-        Return WriteRegistryValue(pWStr1, p2, pValue)
+        pWStr1 = "Software\At\" & appName.Trim
+        Return WriteRegistryValue(pWStr1, valueName, pValue)
     End Function
-    Private Function WriteRegistryValue(ByVal p1 As String, ByVal p2 As String, ByVal pValue As Object) As Integer
+    Private Function WriteRegistryValue(ByVal keyPath As String, ByVal valueName As String, ByVal pValue As Object) As Integer
         Try
             ' CreateSubKey opens the key or creates it along with any missing parent keys.
             ' SetValue picks the registry type from the value's .NET type, for example a string as
             ' REG_SZ and an Integer as REG_DWORD.
-            Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(p1, RegistryKeyPermissionCheck.ReadWriteSubTree)
-            key.SetValue(p2, pValue) 'レジストリ値を作成 
+            Dim key As RegistryKey = Registry.CurrentUser.CreateSubKey(keyPath, RegistryKeyPermissionCheck.ReadWriteSubTree)
+            key.SetValue(valueName, pValue) 'レジストリ値を作成 
             key.Close()
             ' Returns 1 on success. On any failure the message box is shown and -1 is returned.
             Return 1
