@@ -424,10 +424,10 @@ Public Class ClsAtDGVCSVCom
         Else
             ReDim CSVHeader(CSV表示順.Length - 1)
             ReDim HeaderCalArr(-1)
-            ' The title line goes through DGCSV_ToDGV_FmLline. That splits it with CSV type 0 and
+            ' The title line goes through DGCSV_ToDGV_FmLine. That splits it with CSV type 0 and
             ' escape type 0 whatever pCSVType and pEscapeType are, and needs exactly CSV表示順.Length
             ' fields.
-            HeaderCalArr = DGCSV_ToDGV_FmLline(CSV表示順, pCSVStr(0))
+            HeaderCalArr = DGCSV_ToDGV_FmLine(CSV表示順, pCSVStr(0))
             ' An empty result means the field count did not match. Returns before any column is
             ' touched.
             If HeaderCalArr.Length = 0 Then
@@ -994,14 +994,14 @@ ERR_RTN:
         Return CSV調整後データ.Length
     End Function
 
-    Private Function ToDGV_FmLline(ByRef CSV表示順番() As Integer, ByVal pCSVLine As String) As String()
-        Return DGCSV_ToDGV_FmLline(CSV表示順番, pCSVLine)
+    Private Function ToDGV_FmLine(ByRef CSV表示順番() As Integer, ByVal pCSVLine As String) As String()
+        Return DGCSV_ToDGV_FmLine(CSV表示順番, pCSVLine)
     End Function
     ''' <summary>
     ''' Splits the title line in display order. Shows a message and returns an empty array when the
     ''' field count does not match.
     ''' </summary>
-    Private Function DGCSV_ToDGV_FmLline(ByRef CSV表示順番() As Integer, ByVal pCSVLine As String) As String()
+    Private Function DGCSV_ToDGV_FmLine(ByRef CSV表示順番() As Integer, ByVal pCSVLine As String) As String()
         Dim CSVMOJOfst As Integer = 0
         Dim CSV行データ() As String = {}
         Dim CSV調整後データ() As String

@@ -52,7 +52,7 @@ Public Class ClsTablePrint
     Private Const cRowGapBottomDefault As Integer = 19
     Private Const cHeaderHeight As Integer = 87
     Private Const cHeaderBorderAdjust As Integer = 2     'Heder BorderLine位置の微調整
-    Private Const cMarginAdjust As Integer = 4 'Margin位置 : _GetPaperSizeAreaPrintAria（）で使用している
+    Private Const cMarginAdjust As Integer = 4 'Margin位置 : _GetPaperSizeAreaPrintArea（）で使用している
     Private Const cPaintType As Integer = 4 'PaintType 300,300の場合
     Private Const cBarWidthRate As Single = 0.015F
     Private Const cRegPrint As String = "Print"
@@ -463,7 +463,7 @@ Public Class ClsTablePrint
             _marginRight = Frm._marginRight
             _marginTop = Frm._marginTop
             _marginBottom = Frm._marginBottom
-            Call PrintConfigKeep印刷設定保存()
+            Call SavePrintConfig()
         End If
     End Sub
 
@@ -709,7 +709,7 @@ Public Class ClsTablePrint
     ''' <summary>
     ''' The key names must match LoadPrintConfig exactly, or saved values are read back as defaults.
     ''' </summary>
-    Private Sub PrintConfigKeep印刷設定保存()
+    Private Sub SavePrintConfig()
         Dim strAppName As String = My.Application.Info.AssemblyName
         Dim intRtn As Integer = 0
 
@@ -1221,10 +1221,10 @@ Public Class ClsTablePrint
     Private Function _印刷準備(ByVal e As System.Drawing.Printing.PrintPageEventArgs) As Integer
         ' The order matters. The total row is appended first so that it counts in _pagesV, and so
         ' that its formatted totals can widen 列最大文字数 before column widths are fixed.
-        ' _GetPaperSizeAreaPrintAria then sets the fonts, the area and the row gaps that both page
+        ' _GetPaperSizeAreaPrintArea then sets the fonts, the area and the row gaps that both page
         ' counts read.
         _DataSet集計行()
-        _GetPaperSizeAreaPrintAria(e)
+        _GetPaperSizeAreaPrintArea(e)
         _pagesH = _Decision横頁列割付(_areaLeft, _areaWidth, _fontHalfHeight) + 1
         _rowsPerPage = _Decision縦頁行数確定(_areaTop, _areaHeight, _headerBottom, _fontHeight, _rowGapTop, _rowGapBottom)
         ' Rows per page divided by rows, rounded up, with the total row counted. Example: 95 rows
@@ -1235,7 +1235,7 @@ Public Class ClsTablePrint
 
     End Function
 
-    Private Sub _GetPaperSizeAreaPrintAria(ByVal e As System.Drawing.Printing.PrintPageEventArgs)
+    Private Sub _GetPaperSizeAreaPrintArea(ByVal e As System.Drawing.Printing.PrintPageEventArgs)
         Dim lngW, lngH As Integer 'px幅&高さ
         lngW = 0
         lngH = 0
@@ -1389,7 +1389,7 @@ Public Class ClsTablePrint
 
     Private Function _Decision縦頁行数確定(ByVal pTop As Integer, ByVal pHeight As Integer, ByVal ROWHigh印刷幅 As Integer, ByVal pHigh文字基本幅 As Integer, ByVal pROW間隙 As Integer, ByVal pROW2行印刷時必要空き As Integer) As Integer
         Dim lngdrow As Integer
-        ' This is the same pitch as the rows drawn in _印刷_明細. After _GetPaperSizeAreaPrintAria,
+        ' This is the same pitch as the rows drawn in _印刷_明細. After _GetPaperSizeAreaPrintArea,
         ' font height plus both gaps always equals _rowHeight.
         Dim lngRowHeight As Integer = pHigh文字基本幅 + pROW間隙 + pROW2行印刷時必要空き
         lngdrow = 0
