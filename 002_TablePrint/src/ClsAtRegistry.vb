@@ -14,13 +14,13 @@ Public Class ClsAtRegistry
         If pCompany.Trim = "" Then
             pCompany = "Drarozo"
         End If
-        Me.RegKEY_CURRENT_USER = "Software\" & pCompany.Trim & "\Reg\"
+        Me.RegKEY_CURRENT_USER = SoftwareKey & pCompany.Trim & "\Reg\"
 
     End Sub
     '会社変更
     Public Property Company As String
         Get
-            Dim rtn As String = RegKEY_CURRENT_USER.Replace("Software\", "")
+            Dim rtn As String = RegKEY_CURRENT_USER.Replace(SoftwareKey, "")
 
             rtn = objAtCom.atStrRightIsDell(rtn, "\")
 
@@ -30,7 +30,7 @@ Public Class ClsAtRegistry
         Set(value As String)
             ' A blank value is ignored, and the current path is kept.
             If value.Trim <> "" Then
-                RegKEY_CURRENT_USER = "Software\" & value.Trim & "\"
+                RegKEY_CURRENT_USER = SoftwareKey & value.Trim & "\"
             End If
 
         End Set
@@ -77,7 +77,7 @@ Public Class ClsAtRegistry
 
         ' Skips the company prefix. The key is taken straight under Software\ in
         ' HKEY_CURRENT_USER.
-        Dim FullKeyName As String = "Software\" & KeyName
+        Dim FullKeyName As String = SoftwareKey & KeyName
 
         Return AtRegistrySetFullKey(FullKeyName, pSetValueName, plocation)
 
@@ -91,7 +91,7 @@ Public Class ClsAtRegistry
             ' Ensures the company segment ends in "\" before the application name is appended. The
             ' default prefix already ends that way.
             pCompany = objAtCom.atStrRightIsAdd(pCompany.Trim, "\")
-            FullKey = "Software\" & pCompany
+            FullKey = SoftwareKey & pCompany
         End If
 
         FullKey = FullKey & pAppName.Trim & "\" & pModName.Trim & "\" & pSubName.Trim
@@ -203,7 +203,7 @@ Public Class ClsAtRegistry
 
     Public Function AtRegistryReadKey(ByVal KeyName As String, ByVal pGetValueName As String, ByVal pDefault As Object) As Object
 
-        Dim FullKeyName As String = "Software\" & KeyName
+        Dim FullKeyName As String = SoftwareKey & KeyName
 
         Return AtRegistryReadFullKey(FullKeyName, pGetValueName, pDefault)
 
@@ -217,7 +217,7 @@ Public Class ClsAtRegistry
         Else
             pCompany = objAtCom.atStrRightIsAdd(pCompany.Trim, "\")
 
-            FullKey = "Software\" & pCompany
+            FullKey = SoftwareKey & pCompany
         End If
 
         '読込キーを作成
@@ -328,7 +328,7 @@ Public Class ClsAtRegistry
         If pCompanyKey.Trim = "" Then
             Fullkey = Me.RegKEY_CURRENT_USER
         Else
-            Fullkey = "Software\" & pCompanyKey.Trim & "\"
+            Fullkey = SoftwareKey & pCompanyKey.Trim & "\"
         End If
 
         pFullKeyName = Fullkey & pFullKeyName
@@ -441,18 +441,18 @@ Public Class ClsAtRegistry
             pAppName = My.Application.Info.AssemblyName
         End If
 
-        Dim RgfullKeyName As String = "Software\MiroZa\" & pAppName
+        Dim RgfullKeyName As String = InstallRootKey & pAppName
 
-        Ret = Me.AtRegistrySetFullKey(RgfullKeyName, "InstallFolder", System.Windows.Forms.Application.StartupPath)
+        Ret = Me.AtRegistrySetFullKey(RgfullKeyName, InstallFolderValueName, System.Windows.Forms.Application.StartupPath)
         ' Stops at the first failed write. Values written before it stay in the registry.
         If Ret < 0 Then Return -1
 
         'データフォルダー
-        Ret = Me.AtRegistrySetFullKey(RgfullKeyName, "DataFolder", pDataFolder)
+        Ret = Me.AtRegistrySetFullKey(RgfullKeyName, DataFolderValueName, pDataFolder)
         If Ret < 0 Then Return -1
 
         'インストール日付
-        Ret = AtRegistrySetFullKey(RgfullKeyName, "RegInstallDate", objAtCom.GetNowDateInt.ToString)
+        Ret = AtRegistrySetFullKey(RgfullKeyName, InstallDateValueName, objAtCom.GetNowDateInt.ToString)
 
         ' The date write is the last one, so its result (1 or -1) is the overall result.
         Return Ret
@@ -471,7 +471,7 @@ Public Class ClsAtRegistry
             pAppName = My.Application.Info.AssemblyName
         End If
 
-        RgfullKeyName = "Software\MiroZa\" & pAppName
+        RgfullKeyName = InstallRootKey & pAppName
 
         ' Outputs are reset first. After a -1 return, the values not yet reached keep "", or "0"
         ' for the date.
@@ -480,19 +480,19 @@ Public Class ClsAtRegistry
         pYYYYMMDD = "0"
 
         'インストールフォルダー
-        pInstallFolder = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, "InstallFolder", ""))
+        pInstallFolder = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, InstallFolderValueName, ""))
         If pInstallFolder.Trim = "" Then
             Return -1
         End If
 
         'データフォルダー
-        pDataFolder = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, "DataFolder", ""))
+        pDataFolder = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, DataFolderValueName, ""))
         If pDataFolder.Trim = "" Then
             Return -1
         End If
 
         'インストール日付
-        pYYYYMMDD = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, "RegInstallDate", ""))
+        pYYYYMMDD = CStr(Me.AtRegistryReadFullKey(RgfullKeyName, InstallDateValueName, ""))
         If pYYYYMMDD.Trim = "" Then
             Return -1
         End If
@@ -505,18 +505,18 @@ Public Class ClsAtRegistry
     Public Function SetRegProxy(ByVal PproxyFG As Integer, ByVal Pproxy_URL As String, ByVal Pproxy_ID As String, ByVal Pproxy_PW As String, ByVal Pproxy_Bypass() As String) As Integer
         Dim Ret As Integer = 0
 
-        Ret = AtRegistrySet("proxy_data", "proxyFG", PproxyFG.ToString)
+        Ret = AtRegistrySet(ProxyKeyName, "proxyFG", PproxyFG.ToString)
         ' Each step returns at the first failure, so earlier proxy values may already be updated.
         If Ret < 0 Then Return Ret
         ' URL, ID and password are stored encrypted. The flag and the bypass list are stored as
         ' plain text.
-        Ret = AtRegistrySet("proxy_data", "proxy_URL", TextCipher.EncryptPassphrase(Pproxy_URL.Trim, ""))
+        Ret = AtRegistrySet(ProxyKeyName, "proxy_URL", TextCipher.EncryptPassphrase(Pproxy_URL.Trim, ""))
         If Ret < 0 Then Return Ret
-        Ret = AtRegistrySet("proxy_data", "proxy_ID", TextCipher.EncryptPassphrase(Pproxy_ID.Trim, ""))
+        Ret = AtRegistrySet(ProxyKeyName, "proxy_ID", TextCipher.EncryptPassphrase(Pproxy_ID.Trim, ""))
         If Ret < 0 Then Return Ret
-        Ret = AtRegistrySet("proxy_data", "proxy_PW", TextCipher.EncryptPassphrase(Pproxy_PW.Trim, ""))
+        Ret = AtRegistrySet(ProxyKeyName, "proxy_PW", TextCipher.EncryptPassphrase(Pproxy_PW.Trim, ""))
         If Ret < 0 Then Return Ret
-        Ret = AtRegistrySet("proxy_data", "proxy_Bypass", objAtCom.カンマ結合(Pproxy_Bypass))
+        Ret = AtRegistrySet(ProxyKeyName, "proxy_Bypass", objAtCom.カンマ結合(Pproxy_Bypass))
         If Ret < 0 Then Return Ret
 
         Return 1
@@ -532,11 +532,11 @@ Public Class ClsAtRegistry
 
         ' Val yields 0 for a missing or non-numeric flag, so the proxy flag reads as 0 when
         ' nothing is stored.
-        PproxyFG = CInt(Val(AtRegistryRead("proxy_data", "proxyFG", "0")))
-        Pproxy_URL = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead("proxy_data", "proxy_URL", "")), "")
-        Pproxy_ID = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead("proxy_data", "proxy_ID", "")), "")
-        Pproxy_PW = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead("proxy_data", "proxy_PW", "")), "")
-        strProxy_Bypass = CStr(AtRegistryRead("proxy_data", "proxy_Bypass", ""))
+        PproxyFG = CInt(Val(AtRegistryRead(ProxyKeyName, "proxyFG", "0")))
+        Pproxy_URL = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead(ProxyKeyName, "proxy_URL", "")), "")
+        Pproxy_ID = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead(ProxyKeyName, "proxy_ID", "")), "")
+        Pproxy_PW = TextCipher.DecryptChainedDefault(CStr(AtRegistryRead(ProxyKeyName, "proxy_PW", "")), "")
+        strProxy_Bypass = CStr(AtRegistryRead(ProxyKeyName, "proxy_Bypass", ""))
         Pproxy_Bypass = objAtCom.カンマ分解(strProxy_Bypass.Trim)
 
         ' Always returns 1. Missing values simply come back as their defaults.
