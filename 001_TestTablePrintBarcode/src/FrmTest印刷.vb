@@ -107,8 +107,8 @@ Public Class FrmTest印刷
             MsgBox(ex.Message)
         End Try
 
-        Me.LblVersion.Text = "TeblePrintDLL Version= 0.5.0.3"
-        Me.lblBarCodeLicense.Text = "バーコード印刷には、DotNetBarcode 使用"
+        Me.LblVersion.Text = "TeblePrintDLL Version= " & TablePrint.ClsTablePrint.ClsVersion
+        Me.lblBarCodeLicense.Text = TablePrint.ClsTablePrint.BarCodeLicense
 
     End Sub
 
