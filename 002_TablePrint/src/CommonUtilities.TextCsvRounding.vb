@@ -291,7 +291,6 @@ Partial Public Class CommonUtilities
         Dim pStr() As String = New String() {}
         Dim ansContent As String
         Dim i, mx As Integer
-        Dim tmp As String
 
         ' Lines split only on CRLF, so a lone LF stays inside a line. Kept lines are written
         ' untrimmed with a CRLF each, so a non-empty result always ends in CRLF.
@@ -300,7 +299,6 @@ Partial Public Class CommonUtilities
 
         ansContent = ""
         For i = 0 To mx - 1
-            tmp = AtSQL_KTrim(pStr(i))
             If AtSQL_KTrim(pStr(i)) <> "" Then
                 ansContent = ansContent & pStr(i) & vbCrLf
             End If
@@ -367,8 +365,7 @@ Partial Public Class CommonUtilities
     End Function
 
     Sub AtTrim(ByRef tmp As String)
-        Dim tmp2 As String = AtSQL_KTrim(tmp)
-        tmp = tmp2
+        tmp = AtSQL_KTrim(tmp)
     End Sub
 
     Function AtKTrim(ByVal tmp As String) As String
